@@ -1,0 +1,506 @@
+Imports Microsoft.Win32
+Imports Teigha.Colors
+Imports Teigha.DatabaseServices
+Imports Teigha.Geometry
+Imports ServerLicensing.ServerLicensing
+
+Public NotInheritable Class clsLicense
+
+    Public Shared Sub RockCADSupport_License_GetLicenseType()
+        Try
+
+            glCommonLicense.strPublicLicenseType = clsSetting.RockCADSupport_GetFromTXT(glCommonLicense.strPublicLicenseFile, "License Information", "LicenseType", "Standalone")
+
+        Catch ex As System.Exception
+            clsError.RockCADSupport_Exception(ex, "", 0)
+
+        End Try
+    End Sub
+
+    Public Shared Function RockCADSupport_License_LicenseManager(ByVal strMessage As String,
+                                                                 Optional ByVal objForm As System.Windows.Forms.IWin32Window = Nothing,
+                                                                 Optional ByVal bolShowAccessCodeFormRegardless As Boolean = False,
+                                                                 Optional ByVal bolShowMessage As Boolean = False) As Boolean
+        Try
+            clsError.intDebugPosition = 1
+            Dim LicenseKey As System.String = Nothing
+            Dim FingerPrint As String = Nothing
+
+            RockCADSupport_License_GetLicenseType()
+            clsRegistry.RockCADSupport_RegistrySetDWORDvalue(Microsoft.Win32.Registry.CurrentUser, glCommonLicense.strPublicConstLicenseRegKey, "AuthoriseCommandButton_Count", 0)
+
+            glCommonLicense.strPublicLicenseUserCompanyName = clsRegistry.RockCADSupport_RegistryGetValue(Microsoft.Win32.Registry.CurrentUser,
+                                                                              glCommonLicense.strPublicConstLicenseRegKey,
+                                                                              "CompanyName", Nothing)
+            glCommonLicense.strPublicLicenseUserName = clsRegistry.RockCADSupport_RegistryGetValue(Microsoft.Win32.Registry.CurrentUser,
+                                                                       glCommonLicense.strPublicConstLicenseRegKey,
+                                                                       "UserName", Nothing)
+            Dim strNumberOfLicenses As String = clsRegistry.RockCADSupport_RegistryGetValue(Microsoft.Win32.Registry.CurrentUser,
+                                                                                glCommonLicense.strPublicConstLicenseRegKey,
+                                                                                "NetworkOrOnlineNoOfRequestedLicenses", Nothing)
+
+            glCommonLicense.strPublicStandaloneAccessCode = clsSetting.RockCADSupport_GetFromTXT(glCommonLicense.strPublicLicenseFile, "License Information", "StandaloneAccessCode", Nothing)
+            glCommonLicense.strPublicNetworkAccessCode = clsSetting.RockCADSupport_GetFromTXT(glCommonLicense.strPublicLicenseFile, "License Information", "NetworkAccessCode", Nothing)
+            glCommonLicense.strPublicNetworkLicenseFolder = clsSetting.RockCADSupport_GetFromTXT(glCommonLicense.strPublicLicenseFile, "License Information", "NetworkLicenseFolder", Nothing)
+
+            glCommonLicense.strPublicOnlineSerialNo = clsSetting.RockCADSupport_GetFromTXT(glCommonLicense.strPublicLicenseFile, "License Information", "OnlineSerialNo", Nothing)
+            glCommonLicense.strPublicOnlineAccessCode = clsSetting.RockCADSupport_GetFromTXT(glCommonLicense.strPublicLicenseFile, "License Information", "OnlineAccessCode", Nothing)
+
+            If glCommonLicense.strPublicLicenseType.Equals("Standalone") Then
+                clsError.intDebugPosition = 4
+                If clsLicenseStandalone.RockCADSupport_License_StandaloneCheckLicenseKey(glCommonLicense.strPublicStandaloneAccessCode, bolShowMessage) = True Then
+
+                    If bolShowMessage = True Then clsMessaging.RockCADSupport_MsgBox("...Standalone License...")
+
+                    If bolShowAccessCodeFormRegardless = True Then
+                    Else
+                        Return True
+                    End If
+
+                End If
+            ElseIf glCommonLicense.strPublicLicenseType.Equals("Network") Then
+                clsError.intDebugPosition = 5
+                If clsLicenseNetwork.RockCADSupport_License_NetworkCheckLicenseKey(glCommonLicense.strPublicNetworkAccessCode, glCommonLicense.strPublicNetworkLicenseFolder, bolShowAccessCodeFormRegardless, bolShowMessage) = True Then
+
+                    If bolShowMessage = True Then clsMessaging.RockCADSupport_MsgBox("...Network Licence..." &
+                                                                vbCr &
+                                                                vbCr & "Active licenses: " & glCommonLicense.intPublicNetworkLicensesNowActiveCount &
+                                                                vbCr & "Total licenses: " & glCommonLicense.intPublicNetworkTotalNoOfLicenses &
+                                                                vbCr & "Remaining licenses: " & glCommonLicense.intPublicNetworkTotalNoOfLicenses - glCommonLicense.intPublicNetworkLicensesNowActiveCount &
+                                                                vbCr & "Expiry: " & glCommonLicense.strPublicLicenseExpiry)
+
+                    If bolShowAccessCodeFormRegardless = True Then
+                    Else
+                        Return True
+                    End If
+                End If
+            End If
+
+            clsError.intDebugPosition = 7
+            RockCADSupport_License_FirstInstalled()
+
+            Dim LicenseManagerForm As New LicenseManager
+
+            clsError.intDebugPosition = 8
+            If objForm Is Nothing Then
+                LicenseManagerForm.ShowDialog()
+            Else
+                Try
+                    LicenseManagerForm.ShowDialog(objForm)
+                Catch ex As Exception
+                    'problem solving the window forcing off screen
+                    LicenseManagerForm.ShowDialog()
+                End Try
+            End If
+
+            If LicenseManagerForm.DialogResult = Windows.Forms.DialogResult.Cancel Then
+                If RockCADSupport_License_CheckLicense("LicenseManager", "DialogResult.Cancel", bolShowMessage, True, Nothing, Nothing) = True Then Return True Else Return False
+            ElseIf LicenseManagerForm.DialogResult = Windows.Forms.DialogResult.OK Then
+
+                Return True
+
+            Else
+                clsError.intDebugPosition = 9
+                If LicenseManagerForm.DialogResult = Windows.Forms.DialogResult.Ignore Then
+
+                    Dim NumberOfDays As Integer
+                    If RockCADSupport_License_NumberOfDays("LicenseManager", True, NumberOfDays, Nothing) = True Then Return True Else Return False
+
+                End If
+            End If
+        Catch ex As System.Exception
+            clsError.RockCADSupport_Exception(ex, "", clsError.intDebugPosition)
+        End Try
+
+        Return False
+    End Function
+
+
+    Public Shared Function RockCADSupport_License_CheckTrialIsValid(ByVal strCommand As String, Optional ByVal objForm As WindowHandle = Nothing, Optional ByVal bolShowMessage As Boolean = False, Optional ByVal objTestingListBox As System.Windows.Forms.ListBox = Nothing) As Boolean
+
+        Try
+            Dim NumberOfDays As Integer
+            Dim bolTestValue As Boolean = True
+            clsError.intDebugPosition = 2
+            If RockCADSupport_License_NumberOfDays(strCommand, bolShowMessage, NumberOfDays, objTestingListBox) = False Then
+                RockCADSupport_SetLicenseStatus(strCommand, "Trial License Expired.", objTestingListBox, True)
+                Return False
+
+            Else
+                clsError.intDebugPosition = 3
+
+                If clsSetting.RockCADSupport_RunOnce(Nothing, "LicenseManager", clsSystemInfo.RockCADSupport_Date2Julian(Today)) = True Then
+
+                    Return RockCADSupport_License_LicenseManager("RockCADSupport_License_CheckTrialIsValid", objForm)
+
+                Else
+                    RockCADSupport_SetLicenseStatus(strCommand, "Trial License Active.", objTestingListBox, False)
+                    Return True
+
+                End If
+            End If
+
+        Catch ex As System.Exception
+            clsError.RockCADSupport_Exception(ex, "", clsError.intDebugPosition)
+
+        End Try
+        Return False
+    End Function
+
+    Public Shared Function RockCADSupport_License_NumberOfDays(ByVal strCommand As String, ByVal bolShowMessage As Boolean, ByRef intDaysTrialDaysRemaining As Integer, ByVal objTestingListBox As ListBox) As Boolean
+        Try
+
+            If glCommonLicense.strPublicLicenseType.Equals("Standalone") Then
+
+                clsError.intDebugPosition = 1
+                Dim TodayJulian As Double = clsSystemInfo.RockCADSupport_Date2Julian(Today)
+                Dim FirstDateJulian As Double = RockCADSupport_License_FirstInstalled()
+
+                If TodayJulian < FirstDateJulian Then
+                    RockCADSupport_SetLicenseStatus(strCommand, "Please check that your system clock is correct.", objTestingListBox, True)
+                    Return False
+                End If
+
+                Dim NumberOfDaysUsed As Integer = CInt(TodayJulian - FirstDateJulian)
+
+                intDaysTrialDaysRemaining = 30 - NumberOfDaysUsed
+
+                Dim strSetLicenseContent As String
+
+                clsError.intDebugPosition = 2
+                If intDaysTrialDaysRemaining > 0 Then
+                    If intDaysTrialDaysRemaining = 1 Then
+                        strSetLicenseContent = "...StrucPLUS TRIAL will expire in " & intDaysTrialDaysRemaining & " day..." & vbCr & "..Please purchase and activate your license soon..."
+                    Else
+                        strSetLicenseContent = "...StrucPLUS TRIAL will expire in " & intDaysTrialDaysRemaining & " days..." & vbCr & "..Please purchase and activate your license soon..."
+                    End If
+                Else
+                    Dim intLastSuccsessfulLicenseCheckDaysUsed As Integer
+                    clsError.intDebugPosition = 3
+                    Dim strLastSuccsessfulLicenseUserID As String = ""
+                    Dim bolSetAsToday As Boolean = False
+                    Dim strCurrentUserID As String = ""
+
+
+                    RockCADSupport_License_LastSuccsessfulLicenseCheck(bolSetAsToday, strCurrentUserID, intLastSuccsessfulLicenseCheckDaysUsed, strLastSuccsessfulLicenseUserID)
+                    Dim intDayThreeDaysUsed As Integer = TodayJulian - intLastSuccsessfulLicenseCheckDaysUsed
+                    Dim intDaysGraceRemaining As Integer = 2 - intDayThreeDaysUsed
+
+                    If intDaysGraceRemaining > 0 Then
+                        strSetLicenseContent = "...Trial period expired. Grace period active. " & intDaysGraceRemaining & " days remaining..."
+                    Else
+                        clsError.intDebugPosition = 7
+                        If bolShowMessage = True Then RockCADSupport_SetLicenseStatus(strCommand, "...Trial and grace period expired...", objTestingListBox, True)
+
+                        clsError.intDebugPosition = 9
+                        Return False
+                    End If
+
+                End If
+
+                clsError.intDebugPosition = 10
+                If bolShowMessage = True Then RockCADSupport_SetLicenseStatus(strCommand, strSetLicenseContent, objTestingListBox, True)
+                clsError.intDebugPosition = 11
+                Return True
+            Else
+                Return False
+            End If
+
+        Catch ex As System.Exception
+            clsError.RockCADSupport_Exception(ex, "", clsError.intDebugPosition)
+            Return False
+        End Try
+    End Function
+
+
+    Public Shared Function RockCADSupport_License_CheckLicense(ByVal strCommand As String,
+                                                               ByVal strWhy As String,
+                                                               ByVal bolShowMessage As Boolean,
+                                                               ByVal bolFromLicenseManager As Boolean,
+                                                               ByVal objForm As System.Windows.Forms.IWin32Window,
+                                                               ByVal objTestingListBox As System.Windows.Forms.ListBox) As Boolean
+        Try
+            clsError.intDebugPosition = 1
+
+            clsError.intDebugPosition = 10
+            If glCommonLicense.strPublicLicenseType.Equals("Network") Then
+
+                If clsLicenseNetwork.RockCADSupport_License_NetworkCheckLicenseKey("", "", bolShowMessage, False) = True Then
+
+                    If bolShowMessage = True Then clsMessaging.RockCADSupport_MsgBox("...Network Licence..." &
+                                                                  vbCr &
+                                                                  vbCr & "Active licenses: " & glCommonLicense.intPublicNetworkLicensesNowActiveCount &
+                                                                  vbCr & "Total licenses: " & glCommonLicense.intPublicNetworkTotalNoOfLicenses &
+                                                                  vbCr & "Remaining licenses: " & glCommonLicense.intPublicNetworkTotalNoOfLicenses - glCommonLicense.intPublicNetworkLicensesNowActiveCount &
+                                                                  vbCr & "Expiry: " & glCommonLicense.strPublicLicenseExpiry)
+
+                    RockCADSupport_License_LastSuccsessfulLicenseCheck(True,,)
+
+                    Return True
+
+                Else
+                    RockCADSupport_SetLicenseStatus(strCommand, "No Network License.", objTestingListBox, False)
+
+                    If bolFromLicenseManager = False Then Return RockCADSupport_License_LicenseManager("RockCADSupport_License_CheckLicense", objForm)
+                End If
+            ElseIf glCommonLicense.strPublicLicenseType.Equals("Standalone") Then
+
+                If clsLicenseStandalone.RockCADSupport_License_StandaloneCheckLicenseKey = True Then
+
+                    If bolShowMessage = True Then clsMessaging.RockCADSupport_MsgBox("...Standalone License..." & vbCr & "Expiry: " & glCommonLicense.strPublicLicenseExpiry)
+                    RockCADSupport_License_LastSuccsessfulLicenseCheck(True,,)
+                    Return True
+                Else
+                    Return RockCADSupport_License_CheckTrialIsValid(strCommand, Nothing, False, objTestingListBox)
+                End If
+            End If
+        Catch ex As System.Exception
+            clsError.RockCADSupport_Exception(ex, "", clsError.intDebugPosition)
+        End Try
+    End Function
+
+
+    Public Shared Function RockCADSupport_License_FirstInstalled() As Integer
+
+        Try
+
+            Dim TodayJulian As Integer = clsSystemInfo.RockCADSupport_Date2Julian(Today)
+
+            Dim strFirstInstalled As String = clsRegistry.RockCADSupport_RegistryGetValue(Microsoft.Win32.Registry.CurrentUser, "Software\Microsoft\Notepad\CI2021", glCommonLicense.strPublicProductNameEncript, Nothing)
+            If clsOperators.RockCADSupport_NotNothingNotEmpty(strFirstInstalled) = False Then
+                strFirstInstalled = TodayJulian
+                clsRegistry.RockCADSupport_RegistrySetStringValue(Microsoft.Win32.Registry.CurrentUser, "Software\Microsoft\Notepad\CI2021", glCommonLicense.strPublicProductNameEncript, strFirstInstalled)
+            End If
+
+            Dim strFirstInstalledCommon As String = clsRegistry.RockCADSupport_RegistryGetValue(Microsoft.Win32.Registry.CurrentUser, glCommonLicense.strPublicConstLicenseRegKey, "FirstInstalledStrucPLUS", Nothing)
+            If clsOperators.RockCADSupport_NotNothingNotEmpty(strFirstInstalledCommon) = False Then
+                strFirstInstalledCommon = TodayJulian
+                clsRegistry.RockCADSupport_RegistrySetStringValue(Microsoft.Win32.Registry.CurrentUser, glCommonLicense.strPublicConstLicenseRegKey, "FirstInstalledStrucPLUS", strFirstInstalledCommon)
+            End If
+
+
+            Return CInt(strFirstInstalled)
+
+        Catch ex As System.Exception
+            clsError.RockCADSupport_Exception(ex, "", 0)
+            Return 0
+        End Try
+
+    End Function
+
+
+    Public Shared Sub RockCADSupport_License_LastSuccsessfulLicenseCheck(ByVal bolSetAsToday As Boolean,
+                                                                         Optional ByRef strCurrentUserID As String = "",
+                                                                         Optional ByRef intLastSuccsessfulLicense As Integer = 0,
+                                                                         Optional ByRef strLastSuccsessfulLicenseUserID As String = "")
+
+        Try
+
+            Dim TodayJulian As Integer = clsSystemInfo.RockCADSupport_Date2Julian(Today)
+
+            If bolSetAsToday = True Then
+
+                clsRegistry.RockCADSupport_RegistrySetStringValue(Microsoft.Win32.Registry.CurrentUser, glCommonLicense.strPublicConstLicenseRegKey, "LastSuccsessfulLicense", CStr(TodayJulian))
+
+                clsRegistry.RockCADSupport_RegistrySetStringValue(Microsoft.Win32.Registry.CurrentUser, "Software\Microsoft\Notepad\CI2021", glCommonLicense.strPublicProductNameEncript & "Last", CStr(TodayJulian))
+                clsRegistry.RockCADSupport_RegistrySetStringValue(Microsoft.Win32.Registry.CurrentUser, "Software\Microsoft\Notepad\CI2021", glCommonLicense.strPublicProductNameEncript & "LUID", strCurrentUserID)
+            Else
+
+                Dim strLastSuccsessfulLicense As String = clsRegistry.RockCADSupport_RegistryGetValue(Microsoft.Win32.Registry.CurrentUser, "Software\Microsoft\Notepad\CI2021", glCommonLicense.strPublicProductNameEncript & "Last", Nothing)
+                strLastSuccsessfulLicenseUserID = clsRegistry.RockCADSupport_RegistryGetValue(Microsoft.Win32.Registry.CurrentUser, "Software\Microsoft\Notepad\CI2021", glCommonLicense.strPublicProductNameEncript & "LUID", Nothing)
+
+                If clsOperators.RockCADSupport_NotNothingNotEmpty(strLastSuccsessfulLicense) = True Then intLastSuccsessfulLicense = CInt(strLastSuccsessfulLicense)
+
+            End If
+
+        Catch ex As System.Exception
+            clsError.RockCADSupport_Exception(ex, "", 0)
+
+        End Try
+    End Sub
+
+
+    Public Shared Sub RockCADSupport_License_LastSuccsessfulLicenseCheckReset()
+
+        Try
+
+            clsRegistry.RockCADSupport_RegistrySetStringValue(Microsoft.Win32.Registry.CurrentUser, glCommonLicense.strPublicConstLicenseRegKey, "LastSuccsessfulLicense", "")
+            clsRegistry.RockCADSupport_RegistrySetStringValue(Microsoft.Win32.Registry.CurrentUser, "Software\Microsoft\Notepad\CI2021", glCommonLicense.strPublicProductNameEncript & "Last", "")
+
+        Catch ex As System.Exception
+            clsError.RockCADSupport_Exception(ex, "", 0)
+
+        End Try
+    End Sub
+
+
+    Public Shared Sub RockCADSupport_SetLicenseStatus(ByVal strCommand As String,
+                                                      ByVal strLicenseMessage As String,
+                                                      ByVal objTestingListBox As ListBox,
+                                                      ByVal bolDisplayPopOutMessage As Boolean)
+
+        Try
+            Dim strMessageToDisplay As String = "StrucPLUS(tm) 21.1.0 Command. '" &
+                                                strCommand &
+                                                "'. " &
+                                                glCommonLicense.strPublicLicenseType &
+                                                " " &
+                                                strLicenseMessage
+
+            Dim strLicenseStatus As String = "StrucPLUS(tm) 21.1.0 Command. '" &
+                                                strCommand &
+                                                "'. " &
+                                                glCommonLicense.strPublicLicenseType &
+                                                " " &
+                                                strLicenseMessage &
+                                                " Copyright© 2016 DorleRex. All Rights Reserved."
+
+            clsBelvaTroMessaging.BelvaTro_Prompt(strLicenseStatus)
+
+            If bolDisplayPopOutMessage = True Then clsMessaging.RockCADSupport_MsgBox(strMessageToDisplay)
+
+            If IsNothing(objTestingListBox) = False Then
+                objTestingListBox.Items.Add(strLicenseStatus)
+
+            End If
+        Catch ex As System.Exception
+            clsError.RockCADSupport_Exception(ex, "", 0)
+
+        End Try
+    End Sub
+
+
+End Class
+
+Public Class clsLicenseLorsaFen
+
+    Public Shared Function DorleRex(ByVal strCommand As String, Optional objForm As System.Windows.Forms.IWin32Window = Nothing, Optional ByVal bolShowMessage As Boolean = False, Optional objTestingListBox As ListBox = Nothing) As Boolean
+        Try
+
+            glCompany.DorleRex_SetGlobals()
+
+            clsLicense.RockCADSupport_License_GetLicenseType()
+
+            If clsLicense.RockCADSupport_License_CheckLicense(strCommand, "DorleRex", bolShowMessage, False, objForm, objTestingListBox) = True Then
+                Return True
+
+            Else
+
+                Return False
+
+            End If
+        Catch ex As System.Exception
+            clsError.RockCADSupport_Exception(ex, "", 0)
+
+        End Try
+        Return False
+    End Function
+End Class
+
+Public Class clsLicenseStandalone
+
+    Public Shared Function RockCADSupport_License_StandaloneCheckLicenseKey(Optional ByVal StandaloneAccessCode As String = "",
+                                                                            Optional ByVal bolShowMessage As Boolean = False) As Boolean
+        Try
+
+            Dim bolReturnValue As Boolean = True
+            If StandaloneAccessCode = "" Then StandaloneAccessCode = clsSetting.RockCADSupport_GetFromTXT(glCommonLicense.strPublicLicenseFile,
+                                                                                                          "License Information",
+                                                                                                          "StandaloneAccessCode",
+                                                                                                          Nothing)
+
+            If clsOperators.RockCADSupport_NotNothingNotEmpty(StandaloneAccessCode) = False Then
+                If bolShowMessage = True Then clsMessaging.RockCADSupport_MsgBox("Invalid standalone access code. Standalone access code empty..." & vbCr & vbCr & "Please register and obtain your access code soon.." & vbCr & "Contact DorleRex in case of any problems...")
+                Return False
+
+            End If
+
+            Dim strStandaloneAccessCode As String = clsEncript.RockCADSupport_Decrypt(StandaloneAccessCode,
+                                                                                       glCommonLicense.passPhraseVisible,
+                                                                                       glCommonLicense.saltValue,
+                                                                                       glCommonLicense.hashAlgorithm,
+                                                                                       glCommonLicense.passwordIterations,
+                                                                                       glCommonLicense.initVector,
+                                                                                       glCommonLicense.keySize)
+
+            If strStandaloneAccessCode Is Nothing Then
+                If bolShowMessage = True Then clsMessaging.RockCADSupport_MsgBox("Invalid standalone access code..." & vbCr & vbCr & "Please register and obtain your access code soon.." & vbCr & "Contact DorleRex in case of any problems...")
+                Return False
+            End If
+
+            Dim sSplit As String() = Split(strStandaloneAccessCode, "|")
+            Dim intArraySize As Integer = sSplit.Length
+            If intArraySize < 3 Then
+                If bolShowMessage = True Then clsMessaging.RockCADSupport_MsgBox("Invalid standalone access code. Length..." & intArraySize.ToString & vbCr & vbCr & "Please register and obtain your access code soon.." & vbCr & "Contact DorleRex in case of any problems...")
+                Return False
+            End If
+
+            Dim strFeature As String = sSplit(0)
+            Dim strRelease As String = sSplit(1)
+            Dim strHDD As String = sSplit(2)
+
+            If sSplit.Length = 4 Then glCommonLicense.strPublicLicenseExpiry = sSplit(3)
+
+            If Not strFeature.ToLower.Contains("StrucPLUS".ToLower) Then
+
+                If bolShowMessage = True Then clsMessaging.RockCADSupport_MsgBox("Invalid standalone access code. Feature. '" & strFeature & "'..." & vbCr & vbCr & "Please register and obtain your access code soon.." & vbCr & "Contact DorleRex in case of any problems...")
+                Return False
+            End If
+
+            If Not strRelease.ToLower.Contains("2021".ToLower) Then
+                If Not strRelease.ToLower.Contains("ALL".ToLower) Then
+                    If bolShowMessage = True Then clsMessaging.RockCADSupport_MsgBox("Invalid standalone access code. Release year. '" & strRelease & "'..." & vbCr & vbCr & "Please register and obtain your access code soon.." & vbCr & "Contact DorleRex in case of any problems...")
+                    Return False
+
+                End If
+
+            End If
+
+            If Not strHDD.ToLower.Contains(clsSystemInfo.RockCADSupport_GetHardDriveSerialNumber("C:").ToLower) Then
+                If bolShowMessage = True Then clsMessaging.RockCADSupport_MsgBox("Invalid standalone access code. Hard drive serial number. '" & clsSystemInfo.RockCADSupport_GetHardDriveSerialNumber("C:") & "' '" & strHDD & "'..." & vbCr & vbCr & "Please register and obtain your access code soon.." & vbCr & "Contact DorleRex in case of any problems...")
+                Return False
+            End If
+
+            If IsDate(glCommonLicense.strPublicLicenseExpiry) = True Then
+
+                Dim ExpiryDate As Date = glCommonLicense.strPublicLicenseExpiry
+                Dim TodayDate As Date = Today
+                Dim DaysRemaining As Integer = (ExpiryDate - TodayDate).TotalDays
+
+                If Date.Compare(TodayDate, ExpiryDate) > 0 Then
+
+                    If bolShowMessage = True Then clsMessaging.RockCADSupport_MsgBox("Standalone access code expired. '" & glCommonLicense.strPublicLicenseExpiry & "'..." & vbCr & vbCr & "Please register and obtain your access code soon.." & vbCr & "Contact DorleRex in case of any problems...")
+                    Return False
+
+                End If
+
+                If Date.Compare(TodayDate.AddDays(7), ExpiryDate) > 0 Then
+
+                    Dim timespanMessage As String = "in " & DaysRemaining & " days"
+                    If DaysRemaining = 1 Then timespanMessage = "in 1 day"
+                    If DaysRemaining = 0 Then timespanMessage = "today!"
+
+                    clsSetting.RockCADSupport_RunOnce("...Your Standalone License expires " & timespanMessage & vbCr & "Expiry: " & glCommonLicense.strPublicLicenseExpiry & vbCr & "...Please contact DorleRex for license renewal...", "StandaloneLicenseReminder", clsSystemInfo.RockCADSupport_Date2Julian(Today))
+
+
+                End If
+
+            Else
+
+                glCommonLicense.strPublicLicenseExpiry = "Unlimited"
+
+            End If
+
+            If bolShowMessage = True Then clsMessaging.RockCADSupport_MsgBox("...Thank you for licensing StrucPLUS...")
+            Return True
+
+
+        Catch ex As System.Exception
+            clsError.RockCADSupport_Exception(ex, "", 0)
+
+        End Try
+        Return False
+
+    End Function
+
+End Class
