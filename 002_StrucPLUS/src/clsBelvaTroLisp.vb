@@ -163,9 +163,9 @@ Public NotInheritable Class clsBelvaTroLisp
 
             'UPGRADE: TFS41293
             If objValue IsNot Nothing Then
-                clsError.RockCADSupport_Exception(exObjectToStringFormatException, strSymbolName & "'" & vbCr & "'" & objValue.ToString, clsError.intDebugPosition)
+                clsError.DrameVioSupport_Exception(exObjectToStringFormatException, strSymbolName & "'" & vbCr & "'" & objValue.ToString, clsError.intDebugPosition)
             Else
-                clsError.RockCADSupport_Exception(exObjectToStringFormatException, strSymbolName, clsError.intDebugPosition)
+                clsError.DrameVioSupport_Exception(exObjectToStringFormatException, strSymbolName, clsError.intDebugPosition)
             End If
         End Try
 
@@ -327,7 +327,7 @@ Public NotInheritable Class clsBelvaTroLisp
         Catch exceptionWhichIsUnsure As Teigha.Runtime.Exception
             ' Only Teigha.Runtime.Exception is reported here; other exception types reach the
             ' caller.
-            clsError.RockCADSupport_Exception(exceptionWhichIsUnsure, "", 0)
+            clsError.DrameVioSupport_Exception(exceptionWhichIsUnsure, "", 0)
 
         End Try
 

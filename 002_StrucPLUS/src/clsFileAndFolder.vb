@@ -17,11 +17,11 @@ Public NotInheritable Class clsFileAndFolder
     ''' <param name="strFoldeName">folder name</param>
     ''' <returns>true if successful false if unsuccessful</returns>
     ''' <remarks></remarks>
-    Public Shared Function RockCADSupport_CreateFolder(strFoldeName As String) As Boolean
+    Public Shared Function DrameVioSupport_CreateFolder(strFoldeName As String) As Boolean
         ' Nothing or empty input shows a message and returns False without touching the file
         ' system.
-        If clsOperators.RockCADSupport_NotNothingNotEmpty(strFoldeName) = False Then
-            clsMessaging.RockCADSupport_MsgBox("Error, create folder path is empty...")
+        If clsOperators.DrameVioSupport_NotNothingNotEmpty(strFoldeName) = False Then
+            clsMessaging.DrameVioSupport_MsgBox("Error, create folder path is empty...")
             Return False
         End If
 
@@ -36,7 +36,7 @@ Public NotInheritable Class clsFileAndFolder
             End If
 
         Catch ex As Exception
-            clsMessaging.RockCADSupport_MsgBox("Unable to create folder '" & strFoldeName & "'..." & vbCr & ex.Message)
+            clsMessaging.DrameVioSupport_MsgBox("Unable to create folder '" & strFoldeName & "'..." & vbCr & ex.Message)
             Return False
         End Try
         Return True
@@ -55,9 +55,9 @@ Public NotInheritable Class clsFileAndFolder
     ''' 8 - if successful
     ''' </returns>
     ''' <remarks></remarks>
-    Public Shared Function RockCADSupport_WaitForFile(strFoldername As String, strFullFilename As String, intWaitTimeMilliseconds As Integer) As Integer
+    Public Shared Function DrameVioSupport_WaitForFile(strFoldername As String, strFullFilename As String, intWaitTimeMilliseconds As Integer) As Integer
         Try
-            If RockCADSupport_FolderExists(strFoldername, True, "WaitForFile") = False Then Return 2
+            If DrameVioSupport_FolderExists(strFoldername, True, "WaitForFile") = False Then Return 2
             ' A file already present returns 8 at once without watching.
             If File.Exists(strFullFilename) = True Then Return 8
             ' The filter is the bare file name, so only that name in strFoldername is watched, not
@@ -75,7 +75,7 @@ Public NotInheritable Class clsFileAndFolder
             End If
 
         Catch ex As System.Exception
-            clsError.RockCADSupport_Exception(ex, "", 0)
+            clsError.DrameVioSupport_Exception(ex, "", 0)
         End Try
         Return 2
     End Function
@@ -93,7 +93,7 @@ Public NotInheritable Class clsFileAndFolder
     ''' false - file not exists
     ''' </returns>
     ''' <remarks></remarks>
-    Public Shared Function RockCADSupport_FileExists(strFileFullName As String, Optional ByVal bolMessageIfNotFound As Boolean = False) As Boolean
+    Public Shared Function DrameVioSupport_FileExists(strFileFullName As String, Optional ByVal bolMessageIfNotFound As Boolean = False) As Boolean
         Try
             ' Nothing returns False with no message. A folder path also returns False, because
             ' FileInfo checks files only.
@@ -101,14 +101,14 @@ Public NotInheritable Class clsFileAndFolder
             Dim file As New FileInfo(strFileFullName)
             Dim bolReturn As Boolean = file.Exists
             If bolReturn = False And bolMessageIfNotFound = True Then
-                clsMessaging.RockCADSupport_MsgBox("Unable to locate file '" & strFileFullName & "'...")
+                clsMessaging.DrameVioSupport_MsgBox("Unable to locate file '" & strFileFullName & "'...")
             End If
             Return bolReturn
         Catch ex As System.Exception
             If strFileFullName IsNot Nothing Then
-                clsError.RockCADSupport_Exception(ex, strFileFullName, 0)
+                clsError.DrameVioSupport_Exception(ex, strFileFullName, 0)
             Else
-                clsError.RockCADSupport_Exception(ex, "", 0)
+                clsError.DrameVioSupport_Exception(ex, "", 0)
             End If
         End Try
         Return False
@@ -123,10 +123,10 @@ Public NotInheritable Class clsFileAndFolder
     ''' <param name="strFileFullPath">file path</param>
     ''' <returns>file owner string including SID</returns>
     ''' <remarks></remarks>
-    Public Shared Function RockCADSupport_FileOwner(strFileFullPath As String) As String
+    Public Shared Function DrameVioSupport_FileOwner(strFileFullPath As String) As String
         Try
-            If RockCADSupport_FileExists(strFileFullPath) = False Then
-                clsMessaging.RockCADSupport_MsgBox("The file '" & strFileFullPath & "' does not exist to check for ownership...")
+            If DrameVioSupport_FileExists(strFileFullPath) = False Then
+                clsMessaging.DrameVioSupport_MsgBox("The file '" & strFileFullPath & "' does not exist to check for ownership...")
                 ' Nothing is returned when the file is missing, when the descriptor cannot be
                 ' read, or after a logged error.
                 Return Nothing
@@ -142,12 +142,12 @@ Public NotInheritable Class clsFileAndFolder
             If retval = 0 Then
                 Return sd.Owner.Domain & "\" & sd.Owner.Name
             Else
-                clsMessaging.RockCADSupport_MsgBox("Couldn't retrieve security descriptor...")
+                clsMessaging.DrameVioSupport_MsgBox("Couldn't retrieve security descriptor...")
                 Return Nothing
             End If
 
         Catch ex As System.Exception
-            clsError.RockCADSupport_Exception(ex, "", 0)
+            clsError.DrameVioSupport_Exception(ex, "", 0)
         End Try
         Return Nothing
 
@@ -165,13 +165,13 @@ Public NotInheritable Class clsFileAndFolder
     ''' <param name="strMessage">additional warning message</param>
     ''' <returns>true if successful false if unsuccessful</returns>
     ''' <remarks></remarks>
-    Public Shared Function RockCADSupport_FolderExists(strFolder As String, Optional ByVal bolDisplayWarnings As Boolean = True, Optional ByVal strMessage As String = "") As Boolean
+    Public Shared Function DrameVioSupport_FolderExists(strFolder As String, Optional ByVal bolDisplayWarnings As Boolean = True, Optional ByVal strMessage As String = "") As Boolean
         Try
             ' Nothing or empty input returns False without any message, even with warnings on.
-            If clsOperators.RockCADSupport_NotNothingNotEmpty(strFolder) = True Then
+            If clsOperators.DrameVioSupport_NotNothingNotEmpty(strFolder) = True Then
                 Dim dirFolder As New IO.DirectoryInfo(strFolder)
                 If dirFolder.Exists = False And bolDisplayWarnings Then
-                    clsMessaging.RockCADSupport_MsgBox("The folder '" & strFolder & "' does not exist..." & strMessage)
+                    clsMessaging.DrameVioSupport_MsgBox("The folder '" & strFolder & "' does not exist..." & strMessage)
                 End If
                 Return dirFolder.Exists
             Else
@@ -182,9 +182,9 @@ Public NotInheritable Class clsFileAndFolder
             ' With warnings off, exceptions are swallowed and False is returned.
             If bolDisplayWarnings Then
                 If strFolder IsNot Nothing Then
-                    clsError.RockCADSupport_Exception(ex, "Folder Name '" & strFolder & "'...", 0)
+                    clsError.DrameVioSupport_Exception(ex, "Folder Name '" & strFolder & "'...", 0)
                 Else
-                    clsError.RockCADSupport_Exception(ex, "", 0)
+                    clsError.DrameVioSupport_Exception(ex, "", 0)
                 End If
             End If
         End Try
@@ -201,7 +201,7 @@ Public NotInheritable Class clsFileAndFolder
     ''' <param name="strPathName">path name</param>
     ''' <returns>original path name if path not exists or path plus trailing slash if path exists</returns>
     ''' <remarks></remarks>
-    Public Shared Function RockCADSupport_CheckPathFormatAndExists(strPathName As String) As String
+    Public Shared Function DrameVioSupport_CheckPathFormatAndExists(strPathName As String) As String
         ' make sure folder is terminated with backslash
         If Right$(strPathName, 1) <> "\" Then
             ' Nothing or empty input becomes "\" here.
@@ -212,7 +212,7 @@ Public NotInheritable Class clsFileAndFolder
         Const vbDirectory = 16
         ' Attribute 16 lets Dir$ match folders; it returns an empty string when nothing matches.
         If Dir$(strPathName, vbDirectory) = "" Then
-            clsMessaging.RockCADSupport_MsgBox("Path '" & strPathName & "' does not exist...")
+            clsMessaging.DrameVioSupport_MsgBox("Path '" & strPathName & "' does not exist...")
             ' Both branches return the backslash-terminated path; the message is the only sign
             ' that it is missing.
             Return strPathName
@@ -237,19 +237,19 @@ Public NotInheritable Class clsFileAndFolder
     ''' unique file name
     ''' </returns>
     ''' <remarks></remarks>
-    Public Shared Function RockCADSupport_UniqueFileName(
+    Public Shared Function DrameVioSupport_UniqueFileName(
         strFullFileName As String
     ) As String
         Try
 
             ' GetPath drops the last backslash, so it is put back before the base name is joined
             ' on.
-            Dim strPathOnly As String = RockCADSupport_TrailingSlash(RockCADSupport_GetPath(strFullFileName))
-            Dim strFileOnly As String = RockCADSupport_FileNameBaseOnly(strFullFileName)
+            Dim strPathOnly As String = DrameVioSupport_TrailingSlash(DrameVioSupport_GetPath(strFullFileName))
+            Dim strFileOnly As String = DrameVioSupport_FileNameBaseOnly(strFullFileName)
             Dim strExtension As String = Path.GetExtension(strFullFileName)
 
             Dim i As Integer = 1
-            Do While RockCADSupport_FileExists(strFullFileName)
+            Do While DrameVioSupport_FileExists(strFullFileName)
                 ' The counter is appended to the original base name each time, so candidates run
                 ' Draw(1).dwg, Draw(2).dwg, and so on, never Draw(1)(1).dwg. If the first name is
                 ' free it is returned unchanged.
@@ -261,7 +261,7 @@ Public NotInheritable Class clsFileAndFolder
             Return strFullFileName
 
         Catch ex As Exception
-            clsError.RockCADSupport_Exception(ex, "", 0)
+            clsError.DrameVioSupport_Exception(ex, "", 0)
         End Try
         Return Nothing
     End Function
@@ -276,7 +276,7 @@ Public NotInheritable Class clsFileAndFolder
     ''' <param name="strPathAndFile">full file path and file name</param>
     ''' <returns>returns empty string in case no file found</returns>
     ''' <remarks></remarks>
-    Public Shared Function RockCADSupport_GetFile(
+    Public Shared Function DrameVioSupport_GetFile(
         strPathAndFile As String
     ) As String
         Try
@@ -285,7 +285,7 @@ Public NotInheritable Class clsFileAndFolder
             Return Path.GetFileName(strPathAndFile)
 
         Catch ex As Exception
-            clsError.RockCADSupport_Exception(ex, strPathAndFile, 0)
+            clsError.DrameVioSupport_Exception(ex, strPathAndFile, 0)
         End Try
         Return Nothing
     End Function
@@ -300,7 +300,7 @@ Public NotInheritable Class clsFileAndFolder
     ''' <param name="strFileName">full file path and name</param>
     ''' <returns>file path without file name strFileName</returns>
     ''' <remarks></remarks>
-    Public Shared Function RockCADSupport_GetPath(strFileName As String) As String
+    Public Shared Function DrameVioSupport_GetPath(strFileName As String) As String
         Try
 
             ' Only backslashes split the path. "C:\a\b.dwg" gives "C:\a" and "C:\b.dwg" gives
@@ -315,7 +315,7 @@ Public NotInheritable Class clsFileAndFolder
             Return strFileName
 
         Catch ex As Exception
-            clsError.RockCADSupport_Exception(ex, strFileName, 0)
+            clsError.DrameVioSupport_Exception(ex, strFileName, 0)
             Return strFileName
         End Try
     End Function
@@ -337,16 +337,16 @@ Public NotInheritable Class clsFileAndFolder
     ''' returns level up path
     ''' </returns>
     ''' <remarks></remarks>
-    Public Shared Function RockCADSupport_PathHierarchyUp(ByVal strPath As String, ByVal intNumber As Integer) As String
+    Public Shared Function DrameVioSupport_PathHierarchyUp(ByVal strPath As String, ByVal intNumber As Integer) As String
         Try
 
             ' If intNumber exceeds the number of separators, the string runs empty, Left throws
             ' and Nothing is returned. An intNumber of 0 or less returns the path without its
             ' trailing backslash. Nothing or empty input also returns Nothing.
-            If clsOperators.RockCADSupport_NotNothingNotEmpty(strPath) = True Then
+            If clsOperators.DrameVioSupport_NotNothingNotEmpty(strPath) = True Then
                 ' Only one trailing backslash is removed first, so "C:\a\b\" counts the same as
                 ' "C:\a\b". A trailing "/" is not removed and counts as one level.
-                strPath = clsFileAndFolder.RockCADSupport_TrailingSlashNo(strPath)
+                strPath = clsFileAndFolder.DrameVioSupport_TrailingSlashNo(strPath)
                 Dim intCounter As Integer = 1
                 Dim strTmpPath = strPath
                 ' Characters are dropped from the end one at a time, and each separator met counts
@@ -360,7 +360,7 @@ Public NotInheritable Class clsFileAndFolder
             End If
 
         Catch ex As Exception
-            clsError.RockCADSupport_Exception(ex, "", 0)
+            clsError.DrameVioSupport_Exception(ex, "", 0)
         End Try
         Return Nothing
     End Function
@@ -374,7 +374,7 @@ Public NotInheritable Class clsFileAndFolder
     ''' <param name="strFullFileName">full file path</param>
     ''' <returns>drive name from strFullFileName</returns>
     ''' <remarks></remarks>
-    Public Shared Function RockCADSupport_GetDrive(strFullFileName As String) As String
+    Public Shared Function DrameVioSupport_GetDrive(strFullFileName As String) As String
         ' First character only: "C:\x.dwg" gives "C", and a UNC path gives "\".
         Dim strDriveName As String = Left(strFullFileName, 1)
         Return strDriveName
@@ -389,7 +389,7 @@ Public NotInheritable Class clsFileAndFolder
     ''' <param name="OriginalStr"></param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Shared Function RockCADSupport_StripNulls(ByRef OriginalStr As String) As String
+    Public Shared Function DrameVioSupport_StripNulls(ByRef OriginalStr As String) As String
 
         ' This removes the extra Nulls so comparisons will work
         If InStr(OriginalStr, Chr(0)) > 0 Then
@@ -411,18 +411,18 @@ Public NotInheritable Class clsFileAndFolder
     ''' <param name="strIn">file path</param>
     ''' <returns>path with backslash</returns>
     ''' <remarks></remarks>
-    Public Shared Function RockCADSupport_TrailingSlash(strIn As String) As String
+    Public Shared Function DrameVioSupport_TrailingSlash(strIn As String) As String
 
         ' Empty or Nothing input is returned as is rather than turned into "\". Only a backslash
         ' counts as terminator, so "a/" becomes "a/\".
         If Len(strIn) > 0 Then
             If Right(strIn, 1) = "\" Then
-                RockCADSupport_TrailingSlash = strIn
+                DrameVioSupport_TrailingSlash = strIn
             Else
-                RockCADSupport_TrailingSlash = strIn & "\"
+                DrameVioSupport_TrailingSlash = strIn & "\"
             End If
         Else
-            RockCADSupport_TrailingSlash = strIn
+            DrameVioSupport_TrailingSlash = strIn
         End If
 
     End Function
@@ -437,7 +437,7 @@ Public NotInheritable Class clsFileAndFolder
     ''' <param name="strIn">full path</param>
     ''' <returns>path without trailing backslash</returns>
     ''' <remarks></remarks>
-    Public Shared Function RockCADSupport_TrailingSlashNo(strIn As String) As String
+    Public Shared Function DrameVioSupport_TrailingSlashNo(strIn As String) As String
         Dim strTmpOut As String = strIn
 
         If Len(strIn) > 0 Then
@@ -460,22 +460,22 @@ Public NotInheritable Class clsFileAndFolder
     ''' </summary>
     ''' <param name="strFullFileName">full file path and name</param>
     ''' <remarks></remarks>
-    Public Shared Sub RockCADSupport_DeleteFileName(strFullFileName As String, Optional ByVal bolMessageIfFail As Boolean = False)
+    Public Shared Sub DrameVioSupport_DeleteFileName(strFullFileName As String, Optional ByVal bolMessageIfFail As Boolean = False)
         Try
 
-            If RockCADSupport_FileExists(strFullFileName) Then
+            If DrameVioSupport_FileExists(strFullFileName) Then
                 My.Computer.FileSystem.DeleteFile(strFullFileName)
                 ' Checked again after the delete, so a file still present without an exception is
                 ' reported too.
-                If RockCADSupport_FileExists(strFullFileName) And bolMessageIfFail Then
-                    clsMessaging.RockCADSupport_MsgBox("Unable to delete file '" & strFullFileName & "' it could be open by another user...")
+                If DrameVioSupport_FileExists(strFullFileName) And bolMessageIfFail Then
+                    clsMessaging.DrameVioSupport_MsgBox("Unable to delete file '" & strFullFileName & "' it could be open by another user...")
                 End If
             End If
 
         Catch ex As Exception
             ' Failures are silent unless bolMessageIfFail is set.
             If bolMessageIfFail Then
-                clsMessaging.RockCADSupport_MsgBox("Unable to delete file '" & strFullFileName & "' it could be open by another user...")
+                clsMessaging.DrameVioSupport_MsgBox("Unable to delete file '" & strFullFileName & "' it could be open by another user...")
             End If
         End Try
     End Sub
@@ -490,15 +490,15 @@ Public NotInheritable Class clsFileAndFolder
     ''' <param name="strFullFileName">full file path and file name</param>
     ''' <returns>file name</returns>
     ''' <remarks></remarks>
-    Public Shared Function RockCADSupport_FileNameBaseOnly(strFullFileName As String) As String
-        Dim strTmpFile As String = RockCADSupport_GetFile(strFullFileName)
+    Public Shared Function DrameVioSupport_FileNameBaseOnly(strFullFileName As String) As String
+        Dim strTmpFile As String = DrameVioSupport_GetFile(strFullFileName)
         Try
 
             ' Only the last extension is removed: "C:\a\Draw.v2.dwg" gives "Draw.v2".
             Return Path.GetFileNameWithoutExtension(strTmpFile)
 
         Catch ex As Exception
-            clsError.RockCADSupport_Exception(ex, strFullFileName & " - " & strTmpFile, 0)
+            clsError.DrameVioSupport_Exception(ex, strFullFileName & " - " & strTmpFile, 0)
         End Try
         Return Nothing
     End Function
@@ -523,7 +523,7 @@ Public NotInheritable Class clsFileAndFolder
     ''' <param name="strOriginalPath">Path to the file for which the UNC is desired</param>
     ''' <returns>String containing the UNC path or the original file path</returns>
     ''' <remarks></remarks>
-    Public Shared Function RockCADSupport_UNCPath(
+    Public Shared Function DrameVioSupport_UNCPath(
                                                   strOriginalPath As String
                                                  ) As String
         Try
@@ -579,7 +579,7 @@ endTryAgain:
                 Return strOriginalPath
             End If
         Catch ex As Exception
-            clsError.RockCADSupport_Exception(ex, "", 0)
+            clsError.DrameVioSupport_Exception(ex, "", 0)
         End Try
         ' Nothing is returned only when an exception was logged; every API failure returns the
         ' original path instead.
@@ -621,7 +621,7 @@ endTryAgain:
     ''' <param name="lngMaxChars">max characters</param>
     ''' <returns>compacted path</returns>
     ''' <remarks></remarks>
-    Public Shared Function RockCADSupport_CompactPath(
+    Public Shared Function DrameVioSupport_CompactPath(
                                                       strOriginalPath As String,
                                                       lngMaxChars As Long
                                                      ) As String
@@ -636,7 +636,7 @@ endTryAgain:
             Return sTmp.TrimEnd(Chr(0))
 
         Catch ex As Exception
-            clsError.RockCADSupport_Exception(ex, "", 0)
+            clsError.DrameVioSupport_Exception(ex, "", 0)
         End Try
         Return Nothing
     End Function
@@ -658,7 +658,7 @@ endTryAgain:
         DoNext = 1
         DoPrevious = 2
     End Enum
-    Public Shared Function RockCADSupport_BuildListFor_nxt_prv(
+    Public Shared Function DrameVioSupport_BuildListFor_nxt_prv(
                                                                strFullFileName As String,
                                                                strFileType As String,
                                                                objOperation As BuildListForNextOrPrevious
@@ -669,10 +669,10 @@ endTryAgain:
             ' with "*.00*" as the exclude spec.
             Dim strFileExtension As String = Path.GetExtension(strFullFileName)
             Dim strFileWildcart As String = "*" & strFileExtension
-            Dim strInputFile_Path As String = RockCADSupport_GetPath(strFullFileName)
+            Dim strInputFile_Path As String = DrameVioSupport_GetPath(strFullFileName)
             'Now we get all the files with the specific extension - into a list - case the files are not alphabetically sorted in the directry
             Dim strTmpList As New List(Of String)
-            RockCADSupport_ListFileList(strTmpList, strInputFile_Path, strFileWildcart, False, "*.00*")
+            DrameVioSupport_ListFileList(strTmpList, strInputFile_Path, strFileWildcart, False, "*.00*")
 
             'Second list without autosave files (if any exist) since we do not need them
             Dim strFullFileNameList As New List(Of String)
@@ -690,13 +690,13 @@ endTryAgain:
             ' strFullFileName must use the same folder spelling and casing.
             Dim intCurrentIndexInFullList As Integer = strFullFileNameList.IndexOf(strFullFileName)
             If intCurrentIndexInFullList = -1 Then
-                clsMessaging.RockCADSupport_MsgBox("Error '" & strFullFileName & "' not found...")
+                clsMessaging.DrameVioSupport_MsgBox("Error '" & strFullFileName & "' not found...")
                 Return Nothing
             End If
             ' At either end of the list the user is told and Nothing is returned; the list does
             ' not wrap around.
             If (intCurrentIndexInFullList + 1) = strFullFileNameList.Count And objOperation = BuildListForNextOrPrevious.DoNext Then
-                clsMessaging.RockCADSupport_MsgBox("This is the last '" & strFileType & "' in the folder...")
+                clsMessaging.DrameVioSupport_MsgBox("This is the last '" & strFileType & "' in the folder...")
                 Return Nothing
             End If
             If objOperation = BuildListForNextOrPrevious.DoNext Then
@@ -704,7 +704,7 @@ endTryAgain:
             End If
 
             If intCurrentIndexInFullList = 0 And objOperation = BuildListForNextOrPrevious.DoPrevious Then
-                clsMessaging.RockCADSupport_MsgBox("This is the first '" & strFileType & "' in the folder...")
+                clsMessaging.DrameVioSupport_MsgBox("This is the first '" & strFileType & "' in the folder...")
                 Return Nothing
             End If
 
@@ -716,7 +716,7 @@ endTryAgain:
 
 
         Catch ex As Exception
-            clsError.RockCADSupport_Exception(ex, "", 0)
+            clsError.DrameVioSupport_Exception(ex, "", 0)
         End Try
         Return Nothing
     End Function
@@ -740,7 +740,7 @@ endTryAgain:
     ''' <param name="strExcludeFileSpec">exclude filr specifications</param>
     ''' <param name="objListBox">listbox which with display the files</param>
     ''' <remarks></remarks>
-    Public Shared Sub RockCADSupport_ListFileList(ByRef strFileList As List(Of String), strScanFolder As String, strIncludeFileSpec As String, bolIncludeSubfolders As Boolean, Optional strExcludeFileSpec As String = Nothing, Optional ByRef objListBox As ListBox = Nothing)
+    Public Shared Sub DrameVioSupport_ListFileList(ByRef strFileList As List(Of String), strScanFolder As String, strIncludeFileSpec As String, bolIncludeSubfolders As Boolean, Optional strExcludeFileSpec As String = Nothing, Optional ByRef objListBox As ListBox = Nothing)
         ' intDebugPosition is a shared progress marker handed to the error log, so a failure can
         ' be placed within these steps.
         clsError.intDebugPosition = 1
@@ -752,7 +752,7 @@ endTryAgain:
 
             ' A missing folder shows a message and leaves strFileList untouched. Results are
             ' always appended; the list is never cleared here.
-            If RockCADSupport_FolderExists(strScanFolder, True, "ListFileList") = False Then
+            If DrameVioSupport_FolderExists(strScanFolder, True, "ListFileList") = False Then
                 clsError.intDebugPosition = 2
                 Exit Sub
             End If
@@ -763,7 +763,7 @@ endTryAgain:
             ' for ListBox
             Dim intCountFolders As Integer = 0
             clsError.intDebugPosition = 3
-            strScanFolder = RockCADSupport_TrailingSlash(strScanFolder)
+            strScanFolder = DrameVioSupport_TrailingSlash(strScanFolder)
             clsError.intDebugPosition = 4
             If bolIncludeSubfolders Then
                 clsError.intDebugPosition = 5
@@ -778,10 +778,10 @@ endTryAgain:
                         ' if strOrigFolder omitted, assume strScanFolder
                         clsError.intDebugPosition = 7
                         ' strScanFolder is passed twice, as the folder to scan and as the root.
-                        RockCADSupport_ListFileList_SubFolders(objFSO, intCountFolders, strIncludeFileSpec, strExcludeFileSpec, strScanFolder, strScanFolder, strFileList, objListBox)
+                        DrameVioSupport_ListFileList_SubFolders(objFSO, intCountFolders, strIncludeFileSpec, strExcludeFileSpec, strScanFolder, strScanFolder, strFileList, objListBox)
 
                     Catch ex As Exception
-                        clsError.RockCADSupport_Exception(ex, "", clsError.intDebugPosition)
+                        clsError.DrameVioSupport_Exception(ex, "", clsError.intDebugPosition)
                     End Try
                 End If
             Else
@@ -798,7 +798,7 @@ endTryAgain:
                         For Each oFile In My.Computer.FileSystem.GetFiles(strScanFolder, FileIO.SearchOption.SearchTopLevelOnly)
 
                             clsError.intDebugPosition = 11
-                            If clsString.RockCADSupport_TestStringWithSplitAndLike("|", oFile, strIncludeFileSpec, strExcludeFileSpec) = True Then
+                            If clsString.DrameVioSupport_TestStringWithSplitAndLike("|", oFile, strIncludeFileSpec, strExcludeFileSpec) = True Then
                                 If objListBox IsNot Nothing Then
                                     objListBox.Items.Add(oFile)
                                     strFileList.Add(oFile)
@@ -809,15 +809,15 @@ endTryAgain:
                             clsError.intDebugPosition = 13
                         Next
                     Catch ex As Exception
-                        clsError.RockCADSupport_Exception(ex, strScanFolder, 0)
+                        clsError.DrameVioSupport_Exception(ex, strScanFolder, 0)
                     End Try
                 End If
             End If
             If bolError Then
-                clsMessaging.RockCADSupport_MsgBox(strErrorMessage)
+                clsMessaging.DrameVioSupport_MsgBox(strErrorMessage)
             End If
         Catch ex As Exception
-            clsError.RockCADSupport_Exception(ex, "", clsError.intDebugPosition)
+            clsError.DrameVioSupport_Exception(ex, "", clsError.intDebugPosition)
         End Try
     End Sub
 
@@ -840,7 +840,7 @@ endTryAgain:
     ''' <param name="strFileList">file list at root level of strScanFolder</param>
     ''' <param name="objListBox">listbox which with display the files</param>
     ''' <remarks></remarks>
-    Public Shared Sub RockCADSupport_ListFileList_SubFolders(ByRef objFSO As [Object], ByRef intCountFolders As Integer, strIncludeFileSpec As String, strExcludeFileSpec As String, ByRef strScanFolder As String, ByRef strOrigFolder As String, ByRef strFileList As List(Of String), ByRef objListBox As ListBox)
+    Public Shared Sub DrameVioSupport_ListFileList_SubFolders(ByRef objFSO As [Object], ByRef intCountFolders As Integer, strIncludeFileSpec As String, strExcludeFileSpec As String, ByRef strScanFolder As String, ByRef strOrigFolder As String, ByRef strFileList As List(Of String), ByRef objListBox As ListBox)
         ' recursive procdure for subfolders
         Try
             clsError.intDebugPosition = 1
@@ -888,8 +888,8 @@ endTryAgain:
                         ' File names from the FileSystemObject carry no path, so the full path is
                         ' built from the scan folder. Subfolder paths from .Path have no trailing
                         ' backslash, hence TrailingSlash.
-                        strSubFolder = RockCADSupport_TrailingSlash(strScanFolder) & oFile.Name
-                        If clsString.RockCADSupport_TestStringWithSplitAndLike("|", strSubFolder, strIncludeFileSpec, strExcludeFileSpec) = True Then
+                        strSubFolder = DrameVioSupport_TrailingSlash(strScanFolder) & oFile.Name
+                        If clsString.DrameVioSupport_TestStringWithSplitAndLike("|", strSubFolder, strIncludeFileSpec, strExcludeFileSpec) = True Then
                             clsError.intDebugPosition = 9
                             strFileList.Add(strSubFolder)
                             clsError.intDebugPosition = 10
@@ -912,17 +912,17 @@ endTryAgain:
                 For Each objSubfolder In objFiles
                     ' Recursion depth follows folder depth; strOrigFolder is passed down
                     ' unchanged.
-                    RockCADSupport_ListFileList_SubFolders(objFSO, intCountFolders, strIncludeFileSpec, strExcludeFileSpec, objSubfolder.Path, strOrigFolder, strFileList, objListBox)
+                    DrameVioSupport_ListFileList_SubFolders(objFSO, intCountFolders, strIncludeFileSpec, strExcludeFileSpec, objSubfolder.Path, strOrigFolder, strFileList, objListBox)
                 Next
             Catch exx As Exception
 
             End Try
             clsError.intDebugPosition = 13
         Catch ex As Exception
-            If clsOperators.RockCADSupport_NotNothingNotEmpty(strScanFolder) Then
-                clsError.RockCADSupport_Exception(ex, strScanFolder, clsError.intDebugPosition)
+            If clsOperators.DrameVioSupport_NotNothingNotEmpty(strScanFolder) Then
+                clsError.DrameVioSupport_Exception(ex, strScanFolder, clsError.intDebugPosition)
             Else
-                clsError.RockCADSupport_Exception(ex, "", clsError.intDebugPosition)
+                clsError.DrameVioSupport_Exception(ex, "", clsError.intDebugPosition)
             End If
         End Try
     End Sub
@@ -936,7 +936,7 @@ endTryAgain:
     ''' <param name="strSourceFolder">directory to list subfolders</param>
     ''' <param name="strSubFoldersArray">subfolders located in strSourceFolder</param>
     ''' <remarks></remarks>
-    Public Shared Sub RockCADSupport_ListSubFolders(
+    Public Shared Sub DrameVioSupport_ListSubFolders(
                                                     strSourceFolder As String,
                                                     ByRef strSubFoldersArray As String()
                                                    )
@@ -964,7 +964,7 @@ endTryAgain:
             clsError.intDebugPosition = 6
 
         Catch ex As Exception
-            clsError.RockCADSupport_Exception(ex, "", 0)
+            clsError.DrameVioSupport_Exception(ex, "", 0)
         End Try
     End Sub
 
@@ -981,30 +981,30 @@ endTryAgain:
     ''' <param name="bolWarning">display a warning</param>
     ''' <param name="bolWait">Wait for file edit lock to be released to complete opening the file</param>
     ''' <remarks></remarks>
-    Public Shared Function RockCADSupport_OpenDoc(strDocFile As String, bolWarning As Boolean, bolWait As Boolean) As Boolean
+    Public Shared Function DrameVioSupport_OpenDoc(strDocFile As String, bolWarning As Boolean, bolWait As Boolean) As Boolean
         Try
             ' A missing file stops the method only when bolWarning is set; otherwise it still goes
             ' on to the shell call.
-            If RockCADSupport_FileExists(strDocFile) = False And bolWarning = True Then
-                clsMessaging.RockCADSupport_MsgBox("The file '" & strDocFile & "' does not exist or cannot be found to open...")
+            If DrameVioSupport_FileExists(strDocFile) = False And bolWarning = True Then
+                clsMessaging.DrameVioSupport_MsgBox("The file '" & strDocFile & "' does not exist or cannot be found to open...")
                 Return False
             End If
 
             ' Here "read-only" also means locked by another process, as reported by
-            ' RockCADSupport_IsFileReadOnly.
-            If bolWait = True And RockCADSupport_IsFileReadOnly(strDocFile) = True Then
-                If clsMessaging.RockCADSupport_YesNoCancel("The file '" & strDocFile & "' is read-only. Would you like to open the file once it becomes available?...", True) = Windows.Forms.DialogResult.Yes Then
+            ' DrameVioSupport_IsFileReadOnly.
+            If bolWait = True And DrameVioSupport_IsFileReadOnly(strDocFile) = True Then
+                If clsMessaging.DrameVioSupport_YesNoCancel("The file '" & strDocFile & "' is read-only. Would you like to open the file once it becomes available?...", True) = Windows.Forms.DialogResult.Yes Then
                     Dim i As Integer = 0
                     ' Polls once a second up to 100 times, about 100 seconds, blocking the calling
                     ' thread.
-                    While (RockCADSupport_IsFileReadOnly(strDocFile) = True And i < 100)
+                    While (DrameVioSupport_IsFileReadOnly(strDocFile) = True And i < 100)
                         i = i + 1
                         System.Threading.Thread.Sleep(1000)
                     End While
-                    If RockCADSupport_IsFileReadOnly(strDocFile) = False Then
+                    If DrameVioSupport_IsFileReadOnly(strDocFile) = False Then
                         Dim iRetVal0 As Integer = ShellExecute(0, Nothing, strDocFile, Nothing, Nothing, 1)
                     Else
-                        clsMessaging.RockCADSupport_MsgBox("Unable to wait for file '" & strDocFile & "' to become read only...")
+                        clsMessaging.DrameVioSupport_MsgBox("Unable to wait for file '" & strDocFile & "' to become read only...")
                     End If
                 End If
             Else
@@ -1015,7 +1015,7 @@ endTryAgain:
             ' declines to wait.
             Return True
         Catch ex As System.Exception
-            clsError.RockCADSupport_Exception(ex, "", 0)
+            clsError.DrameVioSupport_Exception(ex, "", 0)
         End Try
         Return False
     End Function
@@ -1027,7 +1027,7 @@ endTryAgain:
     ''' </summary>
     ''' <param name="strFullFileName">full file path and file name</param>
     ''' <remarks></remarks>
-    Public Shared Sub RockCADSupport_OpenWithNotePad(strFullFileName As String)
+    Public Shared Sub DrameVioSupport_OpenWithNotePad(strFullFileName As String)
         Try
             Dim str As String
             ' The quotes keep a path with spaces as one argument to Notepad.
@@ -1035,7 +1035,7 @@ endTryAgain:
             Dim intReturn As Integer = Shell(str, vbNormalFocus)
 
         Catch ex As Exception
-            clsError.RockCADSupport_Exception(ex, "", 0)
+            clsError.DrameVioSupport_Exception(ex, "", 0)
         End Try
     End Sub
 
@@ -1048,7 +1048,7 @@ endTryAgain:
     ''' </summary>
     ''' <param name="strFullFileName">full path and file name</param>
     ''' <remarks></remarks>
-    Public Shared Sub RockCADSupport_OpenWithWord(strFullFileName As String)
+    Public Shared Sub DrameVioSupport_OpenWithWord(strFullFileName As String)
         Try
             Dim vrtApp
             Dim vrtDoc
@@ -1059,7 +1059,7 @@ endTryAgain:
             vrtDoc = vrtApp.Documents.Open(strFullFileName)
             vrtDoc.Activate()
         Catch ex As Exception
-            clsError.RockCADSupport_Exception(ex, "", 0)
+            clsError.DrameVioSupport_Exception(ex, "", 0)
         End Try
     End Sub
 #End Region
@@ -1073,7 +1073,7 @@ endTryAgain:
     ''' <returns>false - cannot access the folder
     ''' true - can access the folder</returns>
     ''' <remarks></remarks>
-    Public Shared Function RockCADSupport_CanAccess(dir As DirectoryInfo) As Boolean
+    Public Shared Function DrameVioSupport_CanAccess(dir As DirectoryInfo) As Boolean
         Try
             ' Reading the file list is the access test, and any exception means no access. An
             ' empty folder still returns True.
@@ -1094,7 +1094,7 @@ endTryAgain:
     ''' </summary>
     ''' <param name="strFullFileName">full file path and file name</param>
     ''' <remarks></remarks>
-    Public Shared Sub RockCADSupport_OpenWithExcel(strFullFileName As String)
+    Public Shared Sub DrameVioSupport_OpenWithExcel(strFullFileName As String)
         Try
             clsError.intDebugPosition = 1
             ' The quotes keep a path with spaces as one argument.
@@ -1102,8 +1102,8 @@ endTryAgain:
         Catch ex As Exception
             ' If Excel cannot be started, Explorer opens on the file's folder so the user can open
             ' the file by hand.
-            Dim intReturn As Integer = Shell("explorer.exe """ & RockCADSupport_GetPath(strFullFileName) & """", vbNormalFocus)
-            clsMessaging.RockCADSupport_MsgBox("Unable to open Excel..." & vbCr & ex.Message & vbCr & "Please manually open the file '" & strFullFileName & "'...")
+            Dim intReturn As Integer = Shell("explorer.exe """ & DrameVioSupport_GetPath(strFullFileName) & """", vbNormalFocus)
+            clsMessaging.DrameVioSupport_MsgBox("Unable to open Excel..." & vbCr & ex.Message & vbCr & "Please manually open the file '" & strFullFileName & "'...")
         End Try
     End Sub
 #End Region
@@ -1117,7 +1117,7 @@ endTryAgain:
     ''' <returns>
     ''' true if the application is running</returns>
     ''' <remarks></remarks>
-    Public Shared Function RockCADSupport_IsProcessRunningWithKillOption(
+    Public Shared Function DrameVioSupport_IsProcessRunningWithKillOption(
                                                                     ByVal name As String
                                                                    ) As Boolean
         Try
@@ -1133,7 +1133,7 @@ endTryAgain:
             Return False
 
         Catch ex As Exception
-            clsError.RockCADSupport_Exception(ex, "", 0)
+            clsError.DrameVioSupport_Exception(ex, "", 0)
         End Try
         Return False
     End Function
@@ -1151,7 +1151,7 @@ endTryAgain:
     ''' true - read only
     ''' </returns>
     ''' <remarks></remarks>
-    Public Shared Function RockCADSupport_IsFileReadOnly(strFileName As String) As Boolean
+    Public Shared Function DrameVioSupport_IsFileReadOnly(strFileName As String) As Boolean
         Try
             ' FileShare.None fails with a sharing violation while any other process holds the file
             ' open. A True result therefore covers both a lock and the read-only attribute. The
@@ -1171,7 +1171,7 @@ endTryAgain:
             ' missing file also reports True here.
             Return True ' The file is still locked since we receive an IOException error - therefore the file is open
         Catch ex As Exception
-            clsError.RockCADSupport_Exception(ex, "", 0)
+            clsError.DrameVioSupport_Exception(ex, "", 0)
             ' Any other failure, such as access denied, is logged and also gives True.
             Return True
         End Try
@@ -1190,7 +1190,7 @@ endTryAgain:
     ''' false - if file name is the same as the current document file name
     ''' </returns>
     ''' <remarks></remarks>
-    Public Shared Function RockCADSupport_IsFileReadOnlyExclCurrentDocument(strFullFileName As String, Optional ByVal strCurrentDocFullFileName As String = Nothing) As Boolean
+    Public Shared Function DrameVioSupport_IsFileReadOnlyExclCurrentDocument(strFullFileName As String, Optional ByVal strCurrentDocFullFileName As String = Nothing) As Boolean
         Try
             ' The match against the current document ignores case. A Nothing strFullFileName
             ' throws, is logged, and gives False.
@@ -1203,7 +1203,7 @@ endTryAgain:
             Dim FI As New FileInfo(strFullFileName)
             Return FI.IsReadOnly
         Catch ex As Exception
-            clsError.RockCADSupport_Exception(ex, "", 0)
+            clsError.DrameVioSupport_Exception(ex, "", 0)
         End Try
         Return False
     End Function
@@ -1219,7 +1219,7 @@ endTryAgain:
     ''' <param name="strFolderName">folder name and path</param>
     ''' <returns>short path name</returns>
     ''' <remarks></remarks>
-    Public Shared Function RockCADSupport_FolderShortPath(
+    Public Shared Function DrameVioSupport_FolderShortPath(
                                                           strFolderName As String
                                                          ) As String
         Try
@@ -1232,7 +1232,7 @@ endTryAgain:
             Return Left$(sBuff, lngTmpStr)
 
         Catch ex As Exception
-            clsError.RockCADSupport_Exception(ex, "", 0)
+            clsError.DrameVioSupport_Exception(ex, "", 0)
         End Try
         Return strFolderName
     End Function
@@ -1249,7 +1249,7 @@ endTryAgain:
     ''' <param name="strFolderName">folder name</param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Shared Function RockCADSupport_FolderLongPath(strFolderName As String) As String
+    Public Shared Function DrameVioSupport_FolderLongPath(strFolderName As String) As String
         Try
 
             Dim sBuff As New StringBuilder(256)
@@ -1259,7 +1259,7 @@ endTryAgain:
             GetLongPathName(strFolderName, sBuff, sBuffLen)
             Return sBuff.ToString()
         Catch ex As System.Exception
-            clsError.RockCADSupport_Exception(ex, "", 0)
+            clsError.DrameVioSupport_Exception(ex, "", 0)
         End Try
         Return strFolderName
     End Function
@@ -1273,7 +1273,7 @@ endTryAgain:
     ''' <param name="strCurrentDocumentFullFileNameList">current document file path and file name which should be excluded from the strTmpFileList</param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Shared Function RockCADSupport_SortAndContinueOptionIfReadOnly(
+    Public Shared Function DrameVioSupport_SortAndContinueOptionIfReadOnly(
                                                                           strTmpFileList As List(Of String),
                                                                           strCurrentDocumentFullFileNameList As List(Of String)
                                                                          ) As Boolean
@@ -1290,17 +1290,17 @@ endTryAgain:
                 ' The exclusion list is compared against the lowercased path, so its entries must
                 ' already be lowercase to be skipped.
                 If strCurrentDocumentFullFileNameList.Contains(strFile.ToLower) = False Then
-                    If RockCADSupport_IsFileReadOnly(strFile) = True Then
-                        ' RockCADSupport_FileOwner may show its own message and return Nothing,
+                    If DrameVioSupport_IsFileReadOnly(strFile) = True Then
+                        ' DrameVioSupport_FileOwner may show its own message and return Nothing,
                         ' which leaves the owner part empty between the quotes.
-                        strTmpFileFound &= "'" & strFile & "' by '" & RockCADSupport_FileOwner(strFile) & "'" & vbCr
+                        strTmpFileFound &= "'" & strFile & "' by '" & DrameVioSupport_FileOwner(strFile) & "'" & vbCr
                     End If
                 End If
             Next
             ' Only Yes continues; No, Cancel or closing the dialog all return False. With no
             ' flagged files the user is not asked and True is returned.
             If strTmpFileFound <> "" Then
-                Select Case clsMessaging.RockCADSupport_YesNoCancel("The following file/s are read-only: " & vbCr & vbCr & strTmpFileFound & vbCr & "Would you like to continue?...", True)
+                Select Case clsMessaging.DrameVioSupport_YesNoCancel("The following file/s are read-only: " & vbCr & vbCr & strTmpFileFound & vbCr & "Would you like to continue?...", True)
                     Case DialogResult.Yes
                         Return True
                     Case DialogResult.No
@@ -1314,7 +1314,7 @@ endTryAgain:
                 Return True
             End If
         Catch ex As System.Exception
-            clsError.RockCADSupport_Exception(ex, "", 0)
+            clsError.DrameVioSupport_Exception(ex, "", 0)
         End Try
         Return False
     End Function

@@ -6,18 +6,18 @@ Imports ServerLicensing.ServerLicensing
 
 Public NotInheritable Class clsLicense
 
-    Public Shared Sub RockCADSupport_License_GetLicenseType()
+    Public Shared Sub DrameVioSupport_License_GetLicenseType()
         Try
 
-            glCommonLicense.strPublicLicenseType = clsSetting.RockCADSupport_GetFromTXT(glCommonLicense.strPublicLicenseFile, "License Information", "LicenseType", "Standalone")
+            glCommonLicense.strPublicLicenseType = clsSetting.DrameVioSupport_GetFromTXT(glCommonLicense.strPublicLicenseFile, "License Information", "LicenseType", "Standalone")
 
         Catch ex As System.Exception
-            clsError.RockCADSupport_Exception(ex, "", 0)
+            clsError.DrameVioSupport_Exception(ex, "", 0)
 
         End Try
     End Sub
 
-    Public Shared Function RockCADSupport_License_LicenseManager(ByVal strMessage As String,
+    Public Shared Function DrameVioSupport_License_LicenseManager(ByVal strMessage As String,
                                                                  Optional ByVal objForm As System.Windows.Forms.IWin32Window = Nothing,
                                                                  Optional ByVal bolShowAccessCodeFormRegardless As Boolean = False,
                                                                  Optional ByVal bolShowMessage As Boolean = False) As Boolean
@@ -26,31 +26,31 @@ Public NotInheritable Class clsLicense
             Dim LicenseKey As System.String = Nothing
             Dim FingerPrint As String = Nothing
 
-            RockCADSupport_License_GetLicenseType()
-            clsRegistry.RockCADSupport_RegistrySetDWORDvalue(Microsoft.Win32.Registry.CurrentUser, glCommonLicense.strPublicConstLicenseRegKey, "AuthoriseCommandButton_Count", 0)
+            DrameVioSupport_License_GetLicenseType()
+            clsRegistry.DrameVioSupport_RegistrySetDWORDvalue(Microsoft.Win32.Registry.CurrentUser, glCommonLicense.strPublicConstLicenseRegKey, "AuthoriseCommandButton_Count", 0)
 
-            glCommonLicense.strPublicLicenseUserCompanyName = clsRegistry.RockCADSupport_RegistryGetValue(Microsoft.Win32.Registry.CurrentUser,
+            glCommonLicense.strPublicLicenseUserCompanyName = clsRegistry.DrameVioSupport_RegistryGetValue(Microsoft.Win32.Registry.CurrentUser,
                                                                               glCommonLicense.strPublicConstLicenseRegKey,
                                                                               "CompanyName", Nothing)
-            glCommonLicense.strPublicLicenseUserName = clsRegistry.RockCADSupport_RegistryGetValue(Microsoft.Win32.Registry.CurrentUser,
+            glCommonLicense.strPublicLicenseUserName = clsRegistry.DrameVioSupport_RegistryGetValue(Microsoft.Win32.Registry.CurrentUser,
                                                                        glCommonLicense.strPublicConstLicenseRegKey,
                                                                        "UserName", Nothing)
-            Dim strNumberOfLicenses As String = clsRegistry.RockCADSupport_RegistryGetValue(Microsoft.Win32.Registry.CurrentUser,
+            Dim strNumberOfLicenses As String = clsRegistry.DrameVioSupport_RegistryGetValue(Microsoft.Win32.Registry.CurrentUser,
                                                                                 glCommonLicense.strPublicConstLicenseRegKey,
                                                                                 "NetworkOrOnlineNoOfRequestedLicenses", Nothing)
 
-            glCommonLicense.strPublicStandaloneAccessCode = clsSetting.RockCADSupport_GetFromTXT(glCommonLicense.strPublicLicenseFile, "License Information", "StandaloneAccessCode", Nothing)
-            glCommonLicense.strPublicNetworkAccessCode = clsSetting.RockCADSupport_GetFromTXT(glCommonLicense.strPublicLicenseFile, "License Information", "NetworkAccessCode", Nothing)
-            glCommonLicense.strPublicNetworkLicenseFolder = clsSetting.RockCADSupport_GetFromTXT(glCommonLicense.strPublicLicenseFile, "License Information", "NetworkLicenseFolder", Nothing)
+            glCommonLicense.strPublicStandaloneAccessCode = clsSetting.DrameVioSupport_GetFromTXT(glCommonLicense.strPublicLicenseFile, "License Information", "StandaloneAccessCode", Nothing)
+            glCommonLicense.strPublicNetworkAccessCode = clsSetting.DrameVioSupport_GetFromTXT(glCommonLicense.strPublicLicenseFile, "License Information", "NetworkAccessCode", Nothing)
+            glCommonLicense.strPublicNetworkLicenseFolder = clsSetting.DrameVioSupport_GetFromTXT(glCommonLicense.strPublicLicenseFile, "License Information", "NetworkLicenseFolder", Nothing)
 
-            glCommonLicense.strPublicOnlineSerialNo = clsSetting.RockCADSupport_GetFromTXT(glCommonLicense.strPublicLicenseFile, "License Information", "OnlineSerialNo", Nothing)
-            glCommonLicense.strPublicOnlineAccessCode = clsSetting.RockCADSupport_GetFromTXT(glCommonLicense.strPublicLicenseFile, "License Information", "OnlineAccessCode", Nothing)
+            glCommonLicense.strPublicOnlineSerialNo = clsSetting.DrameVioSupport_GetFromTXT(glCommonLicense.strPublicLicenseFile, "License Information", "OnlineSerialNo", Nothing)
+            glCommonLicense.strPublicOnlineAccessCode = clsSetting.DrameVioSupport_GetFromTXT(glCommonLicense.strPublicLicenseFile, "License Information", "OnlineAccessCode", Nothing)
 
             If glCommonLicense.strPublicLicenseType.Equals("Standalone") Then
                 clsError.intDebugPosition = 4
-                If clsLicenseStandalone.RockCADSupport_License_StandaloneCheckLicenseKey(glCommonLicense.strPublicStandaloneAccessCode, bolShowMessage) = True Then
+                If clsLicenseStandalone.DrameVioSupport_License_StandaloneCheckLicenseKey(glCommonLicense.strPublicStandaloneAccessCode, bolShowMessage) = True Then
 
-                    If bolShowMessage = True Then clsMessaging.RockCADSupport_MsgBox("...Standalone License...")
+                    If bolShowMessage = True Then clsMessaging.DrameVioSupport_MsgBox("...Standalone License...")
 
                     If bolShowAccessCodeFormRegardless = True Then
                     Else
@@ -60,9 +60,9 @@ Public NotInheritable Class clsLicense
                 End If
             ElseIf glCommonLicense.strPublicLicenseType.Equals("Network") Then
                 clsError.intDebugPosition = 5
-                If clsLicenseNetwork.RockCADSupport_License_NetworkCheckLicenseKey(glCommonLicense.strPublicNetworkAccessCode, glCommonLicense.strPublicNetworkLicenseFolder, bolShowAccessCodeFormRegardless, bolShowMessage) = True Then
+                If clsLicenseNetwork.DrameVioSupport_License_NetworkCheckLicenseKey(glCommonLicense.strPublicNetworkAccessCode, glCommonLicense.strPublicNetworkLicenseFolder, bolShowAccessCodeFormRegardless, bolShowMessage) = True Then
 
-                    If bolShowMessage = True Then clsMessaging.RockCADSupport_MsgBox("...Network Licence..." &
+                    If bolShowMessage = True Then clsMessaging.DrameVioSupport_MsgBox("...Network Licence..." &
                                                                 vbCr &
                                                                 vbCr & "Active licenses: " & glCommonLicense.intPublicNetworkLicensesNowActiveCount &
                                                                 vbCr & "Total licenses: " & glCommonLicense.intPublicNetworkTotalNoOfLicenses &
@@ -77,7 +77,7 @@ Public NotInheritable Class clsLicense
             End If
 
             clsError.intDebugPosition = 7
-            RockCADSupport_License_FirstInstalled()
+            DrameVioSupport_License_FirstInstalled()
 
             Dim LicenseManagerForm As New LicenseManager
 
@@ -94,7 +94,7 @@ Public NotInheritable Class clsLicense
             End If
 
             If LicenseManagerForm.DialogResult = Windows.Forms.DialogResult.Cancel Then
-                If RockCADSupport_License_CheckLicense("LicenseManager", "DialogResult.Cancel", bolShowMessage, True, Nothing, Nothing) = True Then Return True Else Return False
+                If DrameVioSupport_License_CheckLicense("LicenseManager", "DialogResult.Cancel", bolShowMessage, True, Nothing, Nothing) = True Then Return True Else Return False
             ElseIf LicenseManagerForm.DialogResult = Windows.Forms.DialogResult.OK Then
 
                 Return True
@@ -104,60 +104,60 @@ Public NotInheritable Class clsLicense
                 If LicenseManagerForm.DialogResult = Windows.Forms.DialogResult.Ignore Then
 
                     Dim NumberOfDays As Integer
-                    If RockCADSupport_License_NumberOfDays("LicenseManager", True, NumberOfDays, Nothing) = True Then Return True Else Return False
+                    If DrameVioSupport_License_NumberOfDays("LicenseManager", True, NumberOfDays, Nothing) = True Then Return True Else Return False
 
                 End If
             End If
         Catch ex As System.Exception
-            clsError.RockCADSupport_Exception(ex, "", clsError.intDebugPosition)
+            clsError.DrameVioSupport_Exception(ex, "", clsError.intDebugPosition)
         End Try
 
         Return False
     End Function
 
 
-    Public Shared Function RockCADSupport_License_CheckTrialIsValid(ByVal strCommand As String, Optional ByVal objForm As WindowHandle = Nothing, Optional ByVal bolShowMessage As Boolean = False, Optional ByVal objTestingListBox As System.Windows.Forms.ListBox = Nothing) As Boolean
+    Public Shared Function DrameVioSupport_License_CheckTrialIsValid(ByVal strCommand As String, Optional ByVal objForm As WindowHandle = Nothing, Optional ByVal bolShowMessage As Boolean = False, Optional ByVal objTestingListBox As System.Windows.Forms.ListBox = Nothing) As Boolean
 
         Try
             Dim NumberOfDays As Integer
             Dim bolTestValue As Boolean = True
             clsError.intDebugPosition = 2
-            If RockCADSupport_License_NumberOfDays(strCommand, bolShowMessage, NumberOfDays, objTestingListBox) = False Then
-                RockCADSupport_SetLicenseStatus(strCommand, "Trial License Expired.", objTestingListBox, True)
+            If DrameVioSupport_License_NumberOfDays(strCommand, bolShowMessage, NumberOfDays, objTestingListBox) = False Then
+                DrameVioSupport_SetLicenseStatus(strCommand, "Trial License Expired.", objTestingListBox, True)
                 Return False
 
             Else
                 clsError.intDebugPosition = 3
 
-                If clsSetting.RockCADSupport_RunOnce(Nothing, "LicenseManager", clsSystemInfo.RockCADSupport_Date2Julian(Today)) = True Then
+                If clsSetting.DrameVioSupport_RunOnce(Nothing, "LicenseManager", clsSystemInfo.DrameVioSupport_Date2Julian(Today)) = True Then
 
-                    Return RockCADSupport_License_LicenseManager("RockCADSupport_License_CheckTrialIsValid", objForm)
+                    Return DrameVioSupport_License_LicenseManager("DrameVioSupport_License_CheckTrialIsValid", objForm)
 
                 Else
-                    RockCADSupport_SetLicenseStatus(strCommand, "Trial License Active.", objTestingListBox, False)
+                    DrameVioSupport_SetLicenseStatus(strCommand, "Trial License Active.", objTestingListBox, False)
                     Return True
 
                 End If
             End If
 
         Catch ex As System.Exception
-            clsError.RockCADSupport_Exception(ex, "", clsError.intDebugPosition)
+            clsError.DrameVioSupport_Exception(ex, "", clsError.intDebugPosition)
 
         End Try
         Return False
     End Function
 
-    Public Shared Function RockCADSupport_License_NumberOfDays(ByVal strCommand As String, ByVal bolShowMessage As Boolean, ByRef intDaysTrialDaysRemaining As Integer, ByVal objTestingListBox As ListBox) As Boolean
+    Public Shared Function DrameVioSupport_License_NumberOfDays(ByVal strCommand As String, ByVal bolShowMessage As Boolean, ByRef intDaysTrialDaysRemaining As Integer, ByVal objTestingListBox As ListBox) As Boolean
         Try
 
             If glCommonLicense.strPublicLicenseType.Equals("Standalone") Then
 
                 clsError.intDebugPosition = 1
-                Dim TodayJulian As Double = clsSystemInfo.RockCADSupport_Date2Julian(Today)
-                Dim FirstDateJulian As Double = RockCADSupport_License_FirstInstalled()
+                Dim TodayJulian As Double = clsSystemInfo.DrameVioSupport_Date2Julian(Today)
+                Dim FirstDateJulian As Double = DrameVioSupport_License_FirstInstalled()
 
                 If TodayJulian < FirstDateJulian Then
-                    RockCADSupport_SetLicenseStatus(strCommand, "Please check that your system clock is correct.", objTestingListBox, True)
+                    DrameVioSupport_SetLicenseStatus(strCommand, "Please check that your system clock is correct.", objTestingListBox, True)
                     Return False
                 End If
 
@@ -182,7 +182,7 @@ Public NotInheritable Class clsLicense
                     Dim strCurrentUserID As String = ""
 
 
-                    RockCADSupport_License_LastSuccsessfulLicenseCheck(bolSetAsToday, strCurrentUserID, intLastSuccsessfulLicenseCheckDaysUsed, strLastSuccsessfulLicenseUserID)
+                    DrameVioSupport_License_LastSuccsessfulLicenseCheck(bolSetAsToday, strCurrentUserID, intLastSuccsessfulLicenseCheckDaysUsed, strLastSuccsessfulLicenseUserID)
                     Dim intDayThreeDaysUsed As Integer = TodayJulian - intLastSuccsessfulLicenseCheckDaysUsed
                     Dim intDaysGraceRemaining As Integer = 2 - intDayThreeDaysUsed
 
@@ -190,7 +190,7 @@ Public NotInheritable Class clsLicense
                         strSetLicenseContent = "...Trial period expired. Grace period active. " & intDaysGraceRemaining & " days remaining..."
                     Else
                         clsError.intDebugPosition = 7
-                        If bolShowMessage = True Then RockCADSupport_SetLicenseStatus(strCommand, "...Trial and grace period expired...", objTestingListBox, True)
+                        If bolShowMessage = True Then DrameVioSupport_SetLicenseStatus(strCommand, "...Trial and grace period expired...", objTestingListBox, True)
 
                         clsError.intDebugPosition = 9
                         Return False
@@ -199,7 +199,7 @@ Public NotInheritable Class clsLicense
                 End If
 
                 clsError.intDebugPosition = 10
-                If bolShowMessage = True Then RockCADSupport_SetLicenseStatus(strCommand, strSetLicenseContent, objTestingListBox, True)
+                If bolShowMessage = True Then DrameVioSupport_SetLicenseStatus(strCommand, strSetLicenseContent, objTestingListBox, True)
                 clsError.intDebugPosition = 11
                 Return True
             Else
@@ -207,13 +207,13 @@ Public NotInheritable Class clsLicense
             End If
 
         Catch ex As System.Exception
-            clsError.RockCADSupport_Exception(ex, "", clsError.intDebugPosition)
+            clsError.DrameVioSupport_Exception(ex, "", clsError.intDebugPosition)
             Return False
         End Try
     End Function
 
 
-    Public Shared Function RockCADSupport_License_CheckLicense(ByVal strCommand As String,
+    Public Shared Function DrameVioSupport_License_CheckLicense(ByVal strCommand As String,
                                                                ByVal strWhy As String,
                                                                ByVal bolShowMessage As Boolean,
                                                                ByVal bolFromLicenseManager As Boolean,
@@ -225,116 +225,116 @@ Public NotInheritable Class clsLicense
             clsError.intDebugPosition = 10
             If glCommonLicense.strPublicLicenseType.Equals("Network") Then
 
-                If clsLicenseNetwork.RockCADSupport_License_NetworkCheckLicenseKey("", "", bolShowMessage, False) = True Then
+                If clsLicenseNetwork.DrameVioSupport_License_NetworkCheckLicenseKey("", "", bolShowMessage, False) = True Then
 
-                    If bolShowMessage = True Then clsMessaging.RockCADSupport_MsgBox("...Network Licence..." &
+                    If bolShowMessage = True Then clsMessaging.DrameVioSupport_MsgBox("...Network Licence..." &
                                                                   vbCr &
                                                                   vbCr & "Active licenses: " & glCommonLicense.intPublicNetworkLicensesNowActiveCount &
                                                                   vbCr & "Total licenses: " & glCommonLicense.intPublicNetworkTotalNoOfLicenses &
                                                                   vbCr & "Remaining licenses: " & glCommonLicense.intPublicNetworkTotalNoOfLicenses - glCommonLicense.intPublicNetworkLicensesNowActiveCount &
                                                                   vbCr & "Expiry: " & glCommonLicense.strPublicLicenseExpiry)
 
-                    RockCADSupport_License_LastSuccsessfulLicenseCheck(True,,)
+                    DrameVioSupport_License_LastSuccsessfulLicenseCheck(True,,)
 
                     Return True
 
                 Else
-                    RockCADSupport_SetLicenseStatus(strCommand, "No Network License.", objTestingListBox, False)
+                    DrameVioSupport_SetLicenseStatus(strCommand, "No Network License.", objTestingListBox, False)
 
-                    If bolFromLicenseManager = False Then Return RockCADSupport_License_LicenseManager("RockCADSupport_License_CheckLicense", objForm)
+                    If bolFromLicenseManager = False Then Return DrameVioSupport_License_LicenseManager("DrameVioSupport_License_CheckLicense", objForm)
                 End If
             ElseIf glCommonLicense.strPublicLicenseType.Equals("Standalone") Then
 
-                If clsLicenseStandalone.RockCADSupport_License_StandaloneCheckLicenseKey = True Then
+                If clsLicenseStandalone.DrameVioSupport_License_StandaloneCheckLicenseKey = True Then
 
-                    If bolShowMessage = True Then clsMessaging.RockCADSupport_MsgBox("...Standalone License..." & vbCr & "Expiry: " & glCommonLicense.strPublicLicenseExpiry)
-                    RockCADSupport_License_LastSuccsessfulLicenseCheck(True,,)
+                    If bolShowMessage = True Then clsMessaging.DrameVioSupport_MsgBox("...Standalone License..." & vbCr & "Expiry: " & glCommonLicense.strPublicLicenseExpiry)
+                    DrameVioSupport_License_LastSuccsessfulLicenseCheck(True,,)
                     Return True
                 Else
-                    Return RockCADSupport_License_CheckTrialIsValid(strCommand, Nothing, False, objTestingListBox)
+                    Return DrameVioSupport_License_CheckTrialIsValid(strCommand, Nothing, False, objTestingListBox)
                 End If
             End If
         Catch ex As System.Exception
-            clsError.RockCADSupport_Exception(ex, "", clsError.intDebugPosition)
+            clsError.DrameVioSupport_Exception(ex, "", clsError.intDebugPosition)
         End Try
     End Function
 
 
-    Public Shared Function RockCADSupport_License_FirstInstalled() As Integer
+    Public Shared Function DrameVioSupport_License_FirstInstalled() As Integer
 
         Try
 
-            Dim TodayJulian As Integer = clsSystemInfo.RockCADSupport_Date2Julian(Today)
+            Dim TodayJulian As Integer = clsSystemInfo.DrameVioSupport_Date2Julian(Today)
 
-            Dim strFirstInstalled As String = clsRegistry.RockCADSupport_RegistryGetValue(Microsoft.Win32.Registry.CurrentUser, "Software\Microsoft\Notepad\CI2021", glCommonLicense.strPublicProductNameEncript, Nothing)
-            If clsOperators.RockCADSupport_NotNothingNotEmpty(strFirstInstalled) = False Then
+            Dim strFirstInstalled As String = clsRegistry.DrameVioSupport_RegistryGetValue(Microsoft.Win32.Registry.CurrentUser, "Software\Microsoft\Notepad\CI2021", glCommonLicense.strPublicProductNameEncript, Nothing)
+            If clsOperators.DrameVioSupport_NotNothingNotEmpty(strFirstInstalled) = False Then
                 strFirstInstalled = TodayJulian
-                clsRegistry.RockCADSupport_RegistrySetStringValue(Microsoft.Win32.Registry.CurrentUser, "Software\Microsoft\Notepad\CI2021", glCommonLicense.strPublicProductNameEncript, strFirstInstalled)
+                clsRegistry.DrameVioSupport_RegistrySetStringValue(Microsoft.Win32.Registry.CurrentUser, "Software\Microsoft\Notepad\CI2021", glCommonLicense.strPublicProductNameEncript, strFirstInstalled)
             End If
 
-            Dim strFirstInstalledCommon As String = clsRegistry.RockCADSupport_RegistryGetValue(Microsoft.Win32.Registry.CurrentUser, glCommonLicense.strPublicConstLicenseRegKey, "FirstInstalledStrucPLUS", Nothing)
-            If clsOperators.RockCADSupport_NotNothingNotEmpty(strFirstInstalledCommon) = False Then
+            Dim strFirstInstalledCommon As String = clsRegistry.DrameVioSupport_RegistryGetValue(Microsoft.Win32.Registry.CurrentUser, glCommonLicense.strPublicConstLicenseRegKey, "FirstInstalledStrucPLUS", Nothing)
+            If clsOperators.DrameVioSupport_NotNothingNotEmpty(strFirstInstalledCommon) = False Then
                 strFirstInstalledCommon = TodayJulian
-                clsRegistry.RockCADSupport_RegistrySetStringValue(Microsoft.Win32.Registry.CurrentUser, glCommonLicense.strPublicConstLicenseRegKey, "FirstInstalledStrucPLUS", strFirstInstalledCommon)
+                clsRegistry.DrameVioSupport_RegistrySetStringValue(Microsoft.Win32.Registry.CurrentUser, glCommonLicense.strPublicConstLicenseRegKey, "FirstInstalledStrucPLUS", strFirstInstalledCommon)
             End If
 
 
             Return CInt(strFirstInstalled)
 
         Catch ex As System.Exception
-            clsError.RockCADSupport_Exception(ex, "", 0)
+            clsError.DrameVioSupport_Exception(ex, "", 0)
             Return 0
         End Try
 
     End Function
 
 
-    Public Shared Sub RockCADSupport_License_LastSuccsessfulLicenseCheck(ByVal bolSetAsToday As Boolean,
+    Public Shared Sub DrameVioSupport_License_LastSuccsessfulLicenseCheck(ByVal bolSetAsToday As Boolean,
                                                                          Optional ByRef strCurrentUserID As String = "",
                                                                          Optional ByRef intLastSuccsessfulLicense As Integer = 0,
                                                                          Optional ByRef strLastSuccsessfulLicenseUserID As String = "")
 
         Try
 
-            Dim TodayJulian As Integer = clsSystemInfo.RockCADSupport_Date2Julian(Today)
+            Dim TodayJulian As Integer = clsSystemInfo.DrameVioSupport_Date2Julian(Today)
 
             If bolSetAsToday = True Then
 
-                clsRegistry.RockCADSupport_RegistrySetStringValue(Microsoft.Win32.Registry.CurrentUser, glCommonLicense.strPublicConstLicenseRegKey, "LastSuccsessfulLicense", CStr(TodayJulian))
+                clsRegistry.DrameVioSupport_RegistrySetStringValue(Microsoft.Win32.Registry.CurrentUser, glCommonLicense.strPublicConstLicenseRegKey, "LastSuccsessfulLicense", CStr(TodayJulian))
 
-                clsRegistry.RockCADSupport_RegistrySetStringValue(Microsoft.Win32.Registry.CurrentUser, "Software\Microsoft\Notepad\CI2021", glCommonLicense.strPublicProductNameEncript & "Last", CStr(TodayJulian))
-                clsRegistry.RockCADSupport_RegistrySetStringValue(Microsoft.Win32.Registry.CurrentUser, "Software\Microsoft\Notepad\CI2021", glCommonLicense.strPublicProductNameEncript & "LUID", strCurrentUserID)
+                clsRegistry.DrameVioSupport_RegistrySetStringValue(Microsoft.Win32.Registry.CurrentUser, "Software\Microsoft\Notepad\CI2021", glCommonLicense.strPublicProductNameEncript & "Last", CStr(TodayJulian))
+                clsRegistry.DrameVioSupport_RegistrySetStringValue(Microsoft.Win32.Registry.CurrentUser, "Software\Microsoft\Notepad\CI2021", glCommonLicense.strPublicProductNameEncript & "LUID", strCurrentUserID)
             Else
 
-                Dim strLastSuccsessfulLicense As String = clsRegistry.RockCADSupport_RegistryGetValue(Microsoft.Win32.Registry.CurrentUser, "Software\Microsoft\Notepad\CI2021", glCommonLicense.strPublicProductNameEncript & "Last", Nothing)
-                strLastSuccsessfulLicenseUserID = clsRegistry.RockCADSupport_RegistryGetValue(Microsoft.Win32.Registry.CurrentUser, "Software\Microsoft\Notepad\CI2021", glCommonLicense.strPublicProductNameEncript & "LUID", Nothing)
+                Dim strLastSuccsessfulLicense As String = clsRegistry.DrameVioSupport_RegistryGetValue(Microsoft.Win32.Registry.CurrentUser, "Software\Microsoft\Notepad\CI2021", glCommonLicense.strPublicProductNameEncript & "Last", Nothing)
+                strLastSuccsessfulLicenseUserID = clsRegistry.DrameVioSupport_RegistryGetValue(Microsoft.Win32.Registry.CurrentUser, "Software\Microsoft\Notepad\CI2021", glCommonLicense.strPublicProductNameEncript & "LUID", Nothing)
 
-                If clsOperators.RockCADSupport_NotNothingNotEmpty(strLastSuccsessfulLicense) = True Then intLastSuccsessfulLicense = CInt(strLastSuccsessfulLicense)
+                If clsOperators.DrameVioSupport_NotNothingNotEmpty(strLastSuccsessfulLicense) = True Then intLastSuccsessfulLicense = CInt(strLastSuccsessfulLicense)
 
             End If
 
         Catch ex As System.Exception
-            clsError.RockCADSupport_Exception(ex, "", 0)
+            clsError.DrameVioSupport_Exception(ex, "", 0)
 
         End Try
     End Sub
 
 
-    Public Shared Sub RockCADSupport_License_LastSuccsessfulLicenseCheckReset()
+    Public Shared Sub DrameVioSupport_License_LastSuccsessfulLicenseCheckReset()
 
         Try
 
-            clsRegistry.RockCADSupport_RegistrySetStringValue(Microsoft.Win32.Registry.CurrentUser, glCommonLicense.strPublicConstLicenseRegKey, "LastSuccsessfulLicense", "")
-            clsRegistry.RockCADSupport_RegistrySetStringValue(Microsoft.Win32.Registry.CurrentUser, "Software\Microsoft\Notepad\CI2021", glCommonLicense.strPublicProductNameEncript & "Last", "")
+            clsRegistry.DrameVioSupport_RegistrySetStringValue(Microsoft.Win32.Registry.CurrentUser, glCommonLicense.strPublicConstLicenseRegKey, "LastSuccsessfulLicense", "")
+            clsRegistry.DrameVioSupport_RegistrySetStringValue(Microsoft.Win32.Registry.CurrentUser, "Software\Microsoft\Notepad\CI2021", glCommonLicense.strPublicProductNameEncript & "Last", "")
 
         Catch ex As System.Exception
-            clsError.RockCADSupport_Exception(ex, "", 0)
+            clsError.DrameVioSupport_Exception(ex, "", 0)
 
         End Try
     End Sub
 
 
-    Public Shared Sub RockCADSupport_SetLicenseStatus(ByVal strCommand As String,
+    Public Shared Sub DrameVioSupport_SetLicenseStatus(ByVal strCommand As String,
                                                       ByVal strLicenseMessage As String,
                                                       ByVal objTestingListBox As ListBox,
                                                       ByVal bolDisplayPopOutMessage As Boolean)
@@ -357,14 +357,14 @@ Public NotInheritable Class clsLicense
 
             clsBelvaTroMessaging.BelvaTro_Prompt(strLicenseStatus)
 
-            If bolDisplayPopOutMessage = True Then clsMessaging.RockCADSupport_MsgBox(strMessageToDisplay)
+            If bolDisplayPopOutMessage = True Then clsMessaging.DrameVioSupport_MsgBox(strMessageToDisplay)
 
             If IsNothing(objTestingListBox) = False Then
                 objTestingListBox.Items.Add(strLicenseStatus)
 
             End If
         Catch ex As System.Exception
-            clsError.RockCADSupport_Exception(ex, "", 0)
+            clsError.DrameVioSupport_Exception(ex, "", 0)
 
         End Try
     End Sub
@@ -379,9 +379,9 @@ Public Class clsLicenseLorsaFen
 
             glCompany.DorleRex_SetGlobals()
 
-            clsLicense.RockCADSupport_License_GetLicenseType()
+            clsLicense.DrameVioSupport_License_GetLicenseType()
 
-            If clsLicense.RockCADSupport_License_CheckLicense(strCommand, "DorleRex", bolShowMessage, False, objForm, objTestingListBox) = True Then
+            If clsLicense.DrameVioSupport_License_CheckLicense(strCommand, "DorleRex", bolShowMessage, False, objForm, objTestingListBox) = True Then
                 Return True
 
             Else
@@ -390,7 +390,7 @@ Public Class clsLicenseLorsaFen
 
             End If
         Catch ex As System.Exception
-            clsError.RockCADSupport_Exception(ex, "", 0)
+            clsError.DrameVioSupport_Exception(ex, "", 0)
 
         End Try
         Return False
@@ -399,23 +399,23 @@ End Class
 
 Public Class clsLicenseStandalone
 
-    Public Shared Function RockCADSupport_License_StandaloneCheckLicenseKey(Optional ByVal StandaloneAccessCode As String = "",
+    Public Shared Function DrameVioSupport_License_StandaloneCheckLicenseKey(Optional ByVal StandaloneAccessCode As String = "",
                                                                             Optional ByVal bolShowMessage As Boolean = False) As Boolean
         Try
 
             Dim bolReturnValue As Boolean = True
-            If StandaloneAccessCode = "" Then StandaloneAccessCode = clsSetting.RockCADSupport_GetFromTXT(glCommonLicense.strPublicLicenseFile,
+            If StandaloneAccessCode = "" Then StandaloneAccessCode = clsSetting.DrameVioSupport_GetFromTXT(glCommonLicense.strPublicLicenseFile,
                                                                                                           "License Information",
                                                                                                           "StandaloneAccessCode",
                                                                                                           Nothing)
 
-            If clsOperators.RockCADSupport_NotNothingNotEmpty(StandaloneAccessCode) = False Then
-                If bolShowMessage = True Then clsMessaging.RockCADSupport_MsgBox("Invalid standalone access code. Standalone access code empty..." & vbCr & vbCr & "Please register and obtain your access code soon.." & vbCr & "Contact DorleRex in case of any problems...")
+            If clsOperators.DrameVioSupport_NotNothingNotEmpty(StandaloneAccessCode) = False Then
+                If bolShowMessage = True Then clsMessaging.DrameVioSupport_MsgBox("Invalid standalone access code. Standalone access code empty..." & vbCr & vbCr & "Please register and obtain your access code soon.." & vbCr & "Contact DorleRex in case of any problems...")
                 Return False
 
             End If
 
-            Dim strStandaloneAccessCode As String = clsEncript.RockCADSupport_Decrypt(StandaloneAccessCode,
+            Dim strStandaloneAccessCode As String = clsEncript.DrameVioSupport_Decrypt(StandaloneAccessCode,
                                                                                        glCommonLicense.passPhraseVisible,
                                                                                        glCommonLicense.saltValue,
                                                                                        glCommonLicense.hashAlgorithm,
@@ -424,14 +424,14 @@ Public Class clsLicenseStandalone
                                                                                        glCommonLicense.keySize)
 
             If strStandaloneAccessCode Is Nothing Then
-                If bolShowMessage = True Then clsMessaging.RockCADSupport_MsgBox("Invalid standalone access code..." & vbCr & vbCr & "Please register and obtain your access code soon.." & vbCr & "Contact DorleRex in case of any problems...")
+                If bolShowMessage = True Then clsMessaging.DrameVioSupport_MsgBox("Invalid standalone access code..." & vbCr & vbCr & "Please register and obtain your access code soon.." & vbCr & "Contact DorleRex in case of any problems...")
                 Return False
             End If
 
             Dim sSplit As String() = Split(strStandaloneAccessCode, "|")
             Dim intArraySize As Integer = sSplit.Length
             If intArraySize < 3 Then
-                If bolShowMessage = True Then clsMessaging.RockCADSupport_MsgBox("Invalid standalone access code. Length..." & intArraySize.ToString & vbCr & vbCr & "Please register and obtain your access code soon.." & vbCr & "Contact DorleRex in case of any problems...")
+                If bolShowMessage = True Then clsMessaging.DrameVioSupport_MsgBox("Invalid standalone access code. Length..." & intArraySize.ToString & vbCr & vbCr & "Please register and obtain your access code soon.." & vbCr & "Contact DorleRex in case of any problems...")
                 Return False
             End If
 
@@ -443,21 +443,21 @@ Public Class clsLicenseStandalone
 
             If Not strFeature.ToLower.Contains("StrucPLUS".ToLower) Then
 
-                If bolShowMessage = True Then clsMessaging.RockCADSupport_MsgBox("Invalid standalone access code. Feature. '" & strFeature & "'..." & vbCr & vbCr & "Please register and obtain your access code soon.." & vbCr & "Contact DorleRex in case of any problems...")
+                If bolShowMessage = True Then clsMessaging.DrameVioSupport_MsgBox("Invalid standalone access code. Feature. '" & strFeature & "'..." & vbCr & vbCr & "Please register and obtain your access code soon.." & vbCr & "Contact DorleRex in case of any problems...")
                 Return False
             End If
 
             If Not strRelease.ToLower.Contains("2021".ToLower) Then
                 If Not strRelease.ToLower.Contains("ALL".ToLower) Then
-                    If bolShowMessage = True Then clsMessaging.RockCADSupport_MsgBox("Invalid standalone access code. Release year. '" & strRelease & "'..." & vbCr & vbCr & "Please register and obtain your access code soon.." & vbCr & "Contact DorleRex in case of any problems...")
+                    If bolShowMessage = True Then clsMessaging.DrameVioSupport_MsgBox("Invalid standalone access code. Release year. '" & strRelease & "'..." & vbCr & vbCr & "Please register and obtain your access code soon.." & vbCr & "Contact DorleRex in case of any problems...")
                     Return False
 
                 End If
 
             End If
 
-            If Not strHDD.ToLower.Contains(clsSystemInfo.RockCADSupport_GetHardDriveSerialNumber("C:").ToLower) Then
-                If bolShowMessage = True Then clsMessaging.RockCADSupport_MsgBox("Invalid standalone access code. Hard drive serial number. '" & clsSystemInfo.RockCADSupport_GetHardDriveSerialNumber("C:") & "' '" & strHDD & "'..." & vbCr & vbCr & "Please register and obtain your access code soon.." & vbCr & "Contact DorleRex in case of any problems...")
+            If Not strHDD.ToLower.Contains(clsSystemInfo.DrameVioSupport_GetHardDriveSerialNumber("C:").ToLower) Then
+                If bolShowMessage = True Then clsMessaging.DrameVioSupport_MsgBox("Invalid standalone access code. Hard drive serial number. '" & clsSystemInfo.DrameVioSupport_GetHardDriveSerialNumber("C:") & "' '" & strHDD & "'..." & vbCr & vbCr & "Please register and obtain your access code soon.." & vbCr & "Contact DorleRex in case of any problems...")
                 Return False
             End If
 
@@ -469,7 +469,7 @@ Public Class clsLicenseStandalone
 
                 If Date.Compare(TodayDate, ExpiryDate) > 0 Then
 
-                    If bolShowMessage = True Then clsMessaging.RockCADSupport_MsgBox("Standalone access code expired. '" & glCommonLicense.strPublicLicenseExpiry & "'..." & vbCr & vbCr & "Please register and obtain your access code soon.." & vbCr & "Contact DorleRex in case of any problems...")
+                    If bolShowMessage = True Then clsMessaging.DrameVioSupport_MsgBox("Standalone access code expired. '" & glCommonLicense.strPublicLicenseExpiry & "'..." & vbCr & vbCr & "Please register and obtain your access code soon.." & vbCr & "Contact DorleRex in case of any problems...")
                     Return False
 
                 End If
@@ -480,7 +480,7 @@ Public Class clsLicenseStandalone
                     If DaysRemaining = 1 Then timespanMessage = "in 1 day"
                     If DaysRemaining = 0 Then timespanMessage = "today!"
 
-                    clsSetting.RockCADSupport_RunOnce("...Your Standalone License expires " & timespanMessage & vbCr & "Expiry: " & glCommonLicense.strPublicLicenseExpiry & vbCr & "...Please contact DorleRex for license renewal...", "StandaloneLicenseReminder", clsSystemInfo.RockCADSupport_Date2Julian(Today))
+                    clsSetting.DrameVioSupport_RunOnce("...Your Standalone License expires " & timespanMessage & vbCr & "Expiry: " & glCommonLicense.strPublicLicenseExpiry & vbCr & "...Please contact DorleRex for license renewal...", "StandaloneLicenseReminder", clsSystemInfo.DrameVioSupport_Date2Julian(Today))
 
 
                 End If
@@ -491,12 +491,12 @@ Public Class clsLicenseStandalone
 
             End If
 
-            If bolShowMessage = True Then clsMessaging.RockCADSupport_MsgBox("...Thank you for licensing StrucPLUS...")
+            If bolShowMessage = True Then clsMessaging.DrameVioSupport_MsgBox("...Thank you for licensing StrucPLUS...")
             Return True
 
 
         Catch ex As System.Exception
-            clsError.RockCADSupport_Exception(ex, "", 0)
+            clsError.DrameVioSupport_Exception(ex, "", 0)
 
         End Try
         Return False

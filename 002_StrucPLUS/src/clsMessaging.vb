@@ -3,7 +3,7 @@ Friend Class clsMessaging
     ''' Reports the time elapsed since glCompany.datePublic_FunctionStartTime, so that value must be
     ''' set before this is called.
     ''' </summary>
-    Public Shared Sub RockCADSupport_EndFunction()
+    Public Shared Sub DrameVioSupport_EndFunction()
         Dim datePublic_FunctionFinishTime As Date = Date.Now
         ' Start minus finish is negative when the start is in the past, and the sign is flipped
         ' when shown. Example: a start of 10:00:00.000 and a finish of 10:00:02.500 give -2500 ms,
@@ -11,10 +11,10 @@ Friend Class clsMessaging
         Dim TimeSpan As System.TimeSpan = glCompany.datePublic_FunctionStartTime.Subtract(datePublic_FunctionFinishTime)
         ' TIME DIFFERENCE IN MILLISECONDS.
         Dim TimeInSeconds As Double = TimeSpan.TotalMilliseconds()
-        RockCADSupport_MsgBox("The time taken to execute the function is: " & (-(TimeInSeconds)) / 1000 & " seconds")
+        DrameVioSupport_MsgBox("The time taken to execute the function is: " & (-(TimeInSeconds)) / 1000 & " seconds")
     End Sub
     '''<summary>MsgBox with 48 character limit, set for developer at title bar...</summary>
-    Public Shared Sub RockCADSupport_MsgBox(ByVal strPrompt As String)
+    Public Shared Sub DrameVioSupport_MsgBox(ByVal strPrompt As String)
         Try
             ' The box width follows the prompt, so short prompts are widened to keep the title
             ' from being cut. A 10-character prompt gets 38 spaces; prompts of 48 or more
@@ -24,21 +24,21 @@ Friend Class clsMessaging
             Dim intStyle As Integer = (4096 Or MsgBoxStyle.MsgBoxSetForeground) '4096 = topmost...
             MsgBox(strPrompt, intStyle, "StrucPLUS(tm) 21.1.0 Message")
         Catch ex As Exception
-            clsError.RockCADSupport_Exception(ex, "", 0) : Exit Sub
+            clsError.DrameVioSupport_Exception(ex, "", 0) : Exit Sub
         End Try
     End Sub
     '''<summary>InputBox Function</summary>
     '''<param name="strPrompt">The InputBox Prompt</param>
     '''<param name="strDefault">The InputBox Default Result</param>
     '''<returns>The Entered Input Result as String</returns>
-    Public Shared Function RockCADSupport_InputBox(ByVal strPrompt As String, Optional ByVal strDefault As String = Nothing) As String
+    Public Shared Function DrameVioSupport_InputBox(ByVal strPrompt As String, Optional ByVal strDefault As String = Nothing) As String
         Try
             ' InputBox returns an empty string both on Cancel and on an empty entry, so the caller
             ' cannot tell the two apart.
             Dim strResultCancel As String = InputBox(strPrompt, "StrucPLUS(tm) 21.1.0 Input", strDefault)
             Return strResultCancel
         Catch ex As Exception
-            clsError.RockCADSupport_Exception(ex, "", 0) : GoTo ExitError
+            clsError.DrameVioSupport_Exception(ex, "", 0) : GoTo ExitError
         End Try
 ExitError:
         Return Nothing : End Function
@@ -48,7 +48,7 @@ ExitError:
     '''<param name="strPrompt">The InputBox Prompt</param>
     '''<param name="strDefault">The InputBox Default Result</param>
     '''<returns>The Entered Input Result as String</returns>
-    Public Shared Function RockCADSupport_InputBoxWithCancel(ByVal strPrompt As String, _
+    Public Shared Function DrameVioSupport_InputBoxWithCancel(ByVal strPrompt As String, _
                                                     Optional ByVal strDefault As String = Nothing) As String
         ' intDebugPosition holds the last step reached, and the error handler below receives it.
         clsError.intDebugPosition = 1
@@ -70,7 +70,7 @@ ExitError:
             clsError.intDebugPosition = 6
             Return strResult
         Catch ex As Exception
-            clsError.RockCADSupport_Exception(ex, "", clsError.intDebugPosition) : GoTo ExitError
+            clsError.DrameVioSupport_Exception(ex, "", clsError.intDebugPosition) : GoTo ExitError
         End Try
 ExitError:
         Return Nothing : End Function
@@ -78,7 +78,7 @@ ExitError:
     ''' <summary>
     ''' Returns False, the Boolean default, when an exception has been handled.
     ''' </summary>
-    Public Shared Function RockCADSupport_YesNo(ByVal strPrompt As String, ByVal bolDefault As Boolean) As Boolean
+    Public Shared Function DrameVioSupport_YesNo(ByVal strPrompt As String, ByVal bolDefault As Boolean) As Boolean
         Try
             Dim intResult As Long
             If bolDefault Then
@@ -88,13 +88,13 @@ ExitError:
             End If
             If intResult = vbYes Then Return True Else Return False
         Catch ex As Exception
-            clsError.RockCADSupport_Exception(ex, "", 0)
+            clsError.DrameVioSupport_Exception(ex, "", 0)
         End Try : End Function
 
     ''' <summary>
     ''' Returns the MsgBoxResult as an Integer (Yes 6, No 7, Cancel 2), or 0 after an exception.
     ''' </summary>
-    Public Shared Function RockCADSupport_YesNoCancel(ByVal strPrompt As String, ByVal bolDefault As Boolean) As Integer
+    Public Shared Function DrameVioSupport_YesNoCancel(ByVal strPrompt As String, ByVal bolDefault As Boolean) As Integer
         Try
             If bolDefault Then
                 Return MsgBox(strPrompt, MsgBoxStyle.YesNoCancel, "StrucPLUS(tm) 21.1.0 Message")
@@ -104,7 +104,7 @@ ExitError:
                 Return MsgBox(strPrompt, (MsgBoxStyle.OkCancel Or MsgBoxStyle.AbortRetryIgnore Or MsgBoxStyle.DefaultButton2), "StrucPLUS(tm) 21.1.0 Message")
             End If
         Catch ex As Exception
-            clsError.RockCADSupport_Exception(ex, "", 0) : Return 0
+            clsError.DrameVioSupport_Exception(ex, "", 0) : Return 0
         End Try : End Function
 
 End Class

@@ -73,10 +73,10 @@ Public NotInheritable Class clsReadWrite
 
     '''<summary>Read a file into a list of string...</summary>
     '''<param name="strFullFileName">The full file name to read...</param>
-    Public Shared Function RockCADSupport_ReadFileToListOfString(ByVal strFullFileName As String) As List(Of String)
+    Public Shared Function DrameVioSupport_ReadFileToListOfString(ByVal strFullFileName As String) As List(Of String)
         Try
             ' A missing file returns Nothing, and an empty file returns an empty list.
-            If clsFileAndFolder.RockCADSupport_FileExists(strFullFileName, True) Then
+            If clsFileAndFolder.DrameVioSupport_FileExists(strFullFileName, True) Then
                 Dim strLine As String = Nothing
                 Dim lstListOfString As New List(Of String)
                 ' FileShare.ReadWrite lets the file be read while another process has it open for
@@ -95,30 +95,30 @@ Public NotInheritable Class clsReadWrite
                 Return lstListOfString
             End If
         Catch ex As Exception
-            clsError.RockCADSupport_Exception(ex, "", 0) : End Try : Return Nothing : End Function
+            clsError.DrameVioSupport_Exception(ex, "", 0) : End Try : Return Nothing : End Function
     '''<summary>Write a list of string into a file.</summary>
     '''<param name="strFullFileName">This is the full file name.</param>
     '''<param name="strListOfString">List of string to write into file.</param>
-    Public Shared Sub RockCADSupport_WriteListOfStringToFile(ByVal strFullFileName As String, ByVal strListOfString As List(Of String))
+    Public Shared Sub DrameVioSupport_WriteListOfStringToFile(ByVal strFullFileName As String, ByVal strListOfString As List(Of String))
         Try 'Open a file handle in create mode.
             ' FileMode.Create truncates an existing file. Encoding.Unicode writes UTF-16
             ' little-endian with a byte-order mark.
             Dim fileWriter As StreamWriter = New StreamWriter(New FileStream(strFullFileName, FileMode.Create), Encoding.Unicode)
             If fileWriter Is Nothing Then
-                clsMessaging.RockCADSupport_MsgBox("Unable to create file '" & strFullFileName & "' to write...")
+                clsMessaging.DrameVioSupport_MsgBox("Unable to create file '" & strFullFileName & "' to write...")
             Else
                 For Each strWriteLine As String In strListOfString
                     fileWriter.WriteLine(strWriteLine) 'Write the line into the file.
                 Next strWriteLine : fileWriter.Close()
             End If
-        Catch ex As Exception : clsError.RockCADSupport_Exception(ex, "", 0) : End Try : End Sub
+        Catch ex As Exception : clsError.DrameVioSupport_Exception(ex, "", 0) : End Try : End Sub
     ''' <summary>
     ''' Returns False if the file is missing or an exception is handled.
     ''' </summary>
-    Public Shared Function RockCADSupport_FileSort(ByVal strFileFullPath As String) As Boolean
+    Public Shared Function DrameVioSupport_FileSort(ByVal strFileFullPath As String) As Boolean
         Try
-            If Not clsFileAndFolder.RockCADSupport_FileExists(strFileFullPath, False) Then
-                clsMessaging.RockCADSupport_MsgBox("The file '" & strFileFullPath & "' does not exist to sort...") : Return False
+            If Not clsFileAndFolder.DrameVioSupport_FileExists(strFileFullPath, False) Then
+                clsMessaging.DrameVioSupport_MsgBox("The file '" & strFileFullPath & "' does not exist to sort...") : Return False
             End If
 
             Dim lstStrings As List(Of String) = New List(Of String) 'my list
@@ -139,7 +139,7 @@ Public NotInheritable Class clsReadWrite
             For Each strLine In lstStrings
                 swSourceFile.WriteLine(strLine)
             Next strLine : swSourceFile.Close() : Return True
-        Catch ex As Exception : clsError.RockCADSupport_Exception(ex, "", 0) : Return False : End Try : End Function
+        Catch ex As Exception : clsError.DrameVioSupport_Exception(ex, "", 0) : Return False : End Try : End Function
 
     ''' <summary>
     ''' Case-insensitive substring search that returns the first matching line. With N following
@@ -147,7 +147,7 @@ Public NotInheritable Class clsReadWrite
     ''' 2 gives three lines. A match near the end of the file gets fewer lines, and no match returns
     ''' Nothing.
     ''' </summary>
-    Public Shared Function RockCADSupport_SearchFileForString(ByVal strFullFileName As String, ByVal strSerachString As String, _
+    Public Shared Function DrameVioSupport_SearchFileForString(ByVal strFullFileName As String, ByVal strSerachString As String, _
                                                               Optional ByVal intNumberOfFollowingLinesToCombine As Integer = 0) As String
         Try : Dim srReader As System.IO.StreamReader = System.IO.File.OpenText(strFullFileName)
             Dim input As String = srReader.ReadLine
@@ -188,7 +188,7 @@ Public NotInheritable Class clsReadWrite
             srReader.Close() ' Close the reader and return a null value
             Return Nothing
         Catch ex As Exception
-            clsError.RockCADSupport_Exception(ex, "", 0)
+            clsError.DrameVioSupport_Exception(ex, "", 0)
             Return Nothing
         End Try : End Function
 End Class

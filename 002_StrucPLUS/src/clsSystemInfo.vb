@@ -29,7 +29,7 @@ Public NotInheritable Class clsSystemInfo
     Private Declare Function GetComputerNameEx Lib "kernel32.dll" Alias "GetComputerNameExA" (ByVal NameType As ComputerNameFormat, ByVal lpBuffer As String, ByRef nSize As Integer) As Integer
     Private Declare Function GetComputerName Lib "kernel32" Alias "GetComputerNameA" (ByVal lpBuffer As String, ByRef nSize As Integer) As Integer
 
-    Public Shared Function RockCADSupport_GetWindowsComputerName() As String
+    Public Shared Function DrameVioSupport_GetWindowsComputerName() As String
         Dim returnValue As Short
         Dim strBuffer As String
         Dim nSize As Integer
@@ -41,15 +41,15 @@ Public NotInheritable Class clsSystemInfo
         returnValue = GetComputerNameEx(eFormat, strBuffer, nSize)
         ' Trim strips the space padding, which leaves the null terminator as the last character.
         ' Left with Len - 1 then drops that terminator.
-        RockCADSupport_GetWindowsComputerName = Trim(strBuffer)
-        RockCADSupport_GetWindowsComputerName = Left(RockCADSupport_GetWindowsComputerName, Len(RockCADSupport_GetWindowsComputerName) - 1)
+        DrameVioSupport_GetWindowsComputerName = Trim(strBuffer)
+        DrameVioSupport_GetWindowsComputerName = Left(DrameVioSupport_GetWindowsComputerName, Len(DrameVioSupport_GetWindowsComputerName) - 1)
     End Function
 
     'I think this is more reliable than GetComputerNameEx as i am worried about saved
     'scripts not knowing the computername (TFS41370)
-    Public Shared Function RockCADSupport_NameOfComputer()
+    Public Shared Function DrameVioSupport_NameOfComputer()
         ' GetComputerName returns the NetBIOS name, which can differ from the DNS host name read
-        ' by RockCADSupport_GetWindowsComputerName.
+        ' by DrameVioSupport_GetWindowsComputerName.
         Dim MAX_COMPUTERNAME_LENGTH As Integer = 256
 
         Dim retVal As String
@@ -67,7 +67,7 @@ Public NotInheritable Class clsSystemInfo
         End If
     End Function
 
-    Public Shared Function RockCADSupport_UserName() As String
+    Public Shared Function DrameVioSupport_UserName() As String
 
         Dim result As Integer
         Dim buf As String
@@ -84,24 +84,24 @@ Public NotInheritable Class clsSystemInfo
         Return buf.Substring(0, buf.IndexOf(ChrW(0)))
     End Function
 
-    Public Shared Function RockCADSupport_GetWindowsUserName() As String
+    Public Shared Function DrameVioSupport_GetWindowsUserName() As String
         Dim returnValue As Short
         Dim strBuffer As String
         Dim nSize As Integer
-        ' Uses the same padding and terminator handling as RockCADSupport_GetWindowsComputerName:
+        ' Uses the same padding and terminator handling as DrameVioSupport_GetWindowsComputerName:
         ' 256 spaces in, Trim, then drop the final null.
         strBuffer = Space(256)
         nSize = Len(strBuffer)
 
         returnValue = GetUserName(strBuffer, nSize)
 
-        RockCADSupport_GetWindowsUserName = Trim(strBuffer)
-        RockCADSupport_GetWindowsUserName = Left(RockCADSupport_GetWindowsUserName, Len(RockCADSupport_GetWindowsUserName) - 1)
+        DrameVioSupport_GetWindowsUserName = Trim(strBuffer)
+        DrameVioSupport_GetWindowsUserName = Left(DrameVioSupport_GetWindowsUserName, Len(DrameVioSupport_GetWindowsUserName) - 1)
     End Function
 
     Private Declare Function WNetGetUser Lib "mpr.dll" Alias "WNetGetUserA" (ByVal lpName As String, ByVal lpUserName As String, ByRef lpnLength As Integer) As Integer
 
-    Public Shared Function RockCADSupport_GetWindowsUserDisplayName() As String
+    Public Shared Function DrameVioSupport_GetWindowsUserDisplayName() As String
         Dim returnValue As Short
         Dim strBuffer As String
         Dim sUsername As String
@@ -126,12 +126,12 @@ Public NotInheritable Class clsSystemInfo
             ' an exception.
             MsgBox("Unable to get the name.")
             'Handle the error, something went terribly wrong!
-            RockCADSupport_GetWindowsUserDisplayName = ""
+            DrameVioSupport_GetWindowsUserDisplayName = ""
             Exit Function
         End If
 
 
-        RockCADSupport_GetWindowsUserDisplayName = strBuffer
+        DrameVioSupport_GetWindowsUserDisplayName = strBuffer
     End Function
 
     ''' <summary>
@@ -248,7 +248,7 @@ Public NotInheritable Class clsSystemInfo
     Private Declare Function HeapAlloc Lib "kernel32" (ByVal hHeap As Integer, ByVal dwFlags As Integer, ByVal dwBytes As Integer) As Integer
     Private Declare Function HeapFree Lib "kernel32" (ByVal hHeap As Integer, ByVal dwFlags As Integer, ByRef lpMem As Long) As Integer
     ''' <summary>
-    ''' Also used as the 50-character buffer length in RockCADSupport_UserName.
+    ''' Also used as the 50-character buffer length in DrameVioSupport_UserName.
     ''' </summary>
     Private Const NCBRESET As Integer = &H32
     Private Const HKEY_LOCAL_MACHINE = &H80000002
@@ -257,23 +257,23 @@ Public NotInheritable Class clsSystemInfo
     ''' strDrive is a drive spec without the trailing backslash, such as "C:". Appending "\" forms
     ''' "C:\".
     ''' </summary>
-    Public Shared Function RockCADSupport_GetHardDriveSerialNumber(ByVal strDrive As String) As String
+    Public Shared Function DrameVioSupport_GetHardDriveSerialNumber(ByVal strDrive As String) As String
         'PURPOSE: Get the serial number of the given drive
         Try
             Dim oFSO = CreateObject("Scripting.FileSystemObject")
             ' The serial is a signed 32-bit value and can be negative. Math.Abs makes it positive,
             ' so -1234 and 1234 both give "1234".
-            RockCADSupport_GetHardDriveSerialNumber = Math.Abs(oFSO.GetDrive(strDrive & "\").SerialNumber)
+            DrameVioSupport_GetHardDriveSerialNumber = Math.Abs(oFSO.GetDrive(strDrive & "\").SerialNumber)
         Catch ex As Exception
             ' Any failure, including a missing or not-ready drive, is reported through clsError
             ' and the function returns Nothing.
-            clsError.RockCADSupport_Exception(ex, "", 0)
-            RockCADSupport_GetHardDriveSerialNumber = Nothing
+            clsError.DrameVioSupport_Exception(ex, "", 0)
+            DrameVioSupport_GetHardDriveSerialNumber = Nothing
         End Try
 
     End Function
 
-    Public Shared Function RockCADSupport_MACAddress() As String
+    Public Shared Function DrameVioSupport_MACAddress() As String
         ' Purpose: Show The MAC Address of A DNS Host-Name
 
         Dim strComputer As String = "."
@@ -282,14 +282,14 @@ Public NotInheritable Class clsSystemInfo
         Dim colItems = objWMIService.Instancesof("Win32_NetworkAdapterConfiguration")
         Dim objItem
         Dim objNet = CreateObject("WScript.Network")
-        RockCADSupport_MACAddress = ""
+        DrameVioSupport_MACAddress = ""
         ' The loop does not stop at a match, so the last adapter whose DNS host name equals the
         ' computer name wins. A message box appears for every match. If none match, the result
         ' stays "".
         For Each objItem In colItems '' <<== Loop
             If objItem.DNSHostname = objNet.computerName Then
                 '' << Main Portion of Getting the MAC Address >>
-                RockCADSupport_MACAddress = objItem.MacAddress
+                DrameVioSupport_MACAddress = objItem.MacAddress
 
                 MsgBox("Description: " & objItem.Description & vbCr & _
                     "DNS Hostname: " & objItem.DNSHostname & vbCr & _
@@ -298,16 +298,16 @@ Public NotInheritable Class clsSystemInfo
         Next
     End Function
 
-    Public Shared Function RockCADSupport_wmiGetDomain() As String
+    Public Shared Function DrameVioSupport_wmiGetDomain() As String
         ' Purpose: Get a Given Computer's Domain Information
         Dim objItem
 
-        RockCADSupport_wmiGetDomain = ""
+        DrameVioSupport_wmiGetDomain = ""
         ' If the loop runs more than once, the last Domain value is kept. If it finds no instance,
         ' "" is returned.
         For Each objItem In GetObject("winmgmts:\").Instancesof("Win32_ComputerSystem") '' << == LOOP
             '' << Main Function of Getting a Computer's Domain >>
-            RockCADSupport_wmiGetDomain = objItem.Domain
+            DrameVioSupport_wmiGetDomain = objItem.Domain
         Next
     End Function
 
@@ -316,43 +316,43 @@ Public NotInheritable Class clsSystemInfo
     ''' separated. For example, "2007,2003" means both the 12.0 and 11.0 keys are present. Only 8.0
     ''' to 12.0 are checked, and none found gives "".
     ''' </summary>
-    Public Shared Function RockCADSupport_get_MicrosoftOfficeVersion() As String
+    Public Shared Function DrameVioSupport_get_MicrosoftOfficeVersion() As String
         Dim strPrimaryRegField As String
         Dim strCommonSubfield As String
 
         strPrimaryRegField = "SOFTWARE\Microsoft\Office\"
         strCommonSubfield = "\Common\InstallRoot"
 
-        RockCADSupport_get_MicrosoftOfficeVersion = ""
-        If clsRegistry.RockCADSupport_regGet_KeyExist(Microsoft.Win32.Registry.LocalMachine, strPrimaryRegField & "12.0" & strCommonSubfield) Then
-            RockCADSupport_get_MicrosoftOfficeVersion = "2007"
+        DrameVioSupport_get_MicrosoftOfficeVersion = ""
+        If clsRegistry.DrameVioSupport_regGet_KeyExist(Microsoft.Win32.Registry.LocalMachine, strPrimaryRegField & "12.0" & strCommonSubfield) Then
+            DrameVioSupport_get_MicrosoftOfficeVersion = "2007"
         End If
-        If clsRegistry.RockCADSupport_regGet_KeyExist(Microsoft.Win32.Registry.LocalMachine, strPrimaryRegField & "11.0" & strCommonSubfield) Then 'Office 11
-            If Len(RockCADSupport_get_MicrosoftOfficeVersion) > 0 Then
-                RockCADSupport_get_MicrosoftOfficeVersion = RockCADSupport_get_MicrosoftOfficeVersion & ",2003"
+        If clsRegistry.DrameVioSupport_regGet_KeyExist(Microsoft.Win32.Registry.LocalMachine, strPrimaryRegField & "11.0" & strCommonSubfield) Then 'Office 11
+            If Len(DrameVioSupport_get_MicrosoftOfficeVersion) > 0 Then
+                DrameVioSupport_get_MicrosoftOfficeVersion = DrameVioSupport_get_MicrosoftOfficeVersion & ",2003"
             Else
-                RockCADSupport_get_MicrosoftOfficeVersion = "2003"
+                DrameVioSupport_get_MicrosoftOfficeVersion = "2003"
             End If
         End If
-        If clsRegistry.RockCADSupport_regGet_KeyExist(Microsoft.Win32.Registry.LocalMachine, strPrimaryRegField & "10.0" & strCommonSubfield) Then
-            If Len(RockCADSupport_get_MicrosoftOfficeVersion) > 0 Then
-                RockCADSupport_get_MicrosoftOfficeVersion = RockCADSupport_get_MicrosoftOfficeVersion & ",2002"
+        If clsRegistry.DrameVioSupport_regGet_KeyExist(Microsoft.Win32.Registry.LocalMachine, strPrimaryRegField & "10.0" & strCommonSubfield) Then
+            If Len(DrameVioSupport_get_MicrosoftOfficeVersion) > 0 Then
+                DrameVioSupport_get_MicrosoftOfficeVersion = DrameVioSupport_get_MicrosoftOfficeVersion & ",2002"
             Else
-                RockCADSupport_get_MicrosoftOfficeVersion = "2002"
+                DrameVioSupport_get_MicrosoftOfficeVersion = "2002"
             End If
         End If
-        If clsRegistry.RockCADSupport_regGet_KeyExist(Microsoft.Win32.Registry.LocalMachine, strPrimaryRegField & "9.0" & strCommonSubfield) Then
-            If Len(RockCADSupport_get_MicrosoftOfficeVersion) > 0 Then
-                RockCADSupport_get_MicrosoftOfficeVersion = RockCADSupport_get_MicrosoftOfficeVersion & ",2000"
+        If clsRegistry.DrameVioSupport_regGet_KeyExist(Microsoft.Win32.Registry.LocalMachine, strPrimaryRegField & "9.0" & strCommonSubfield) Then
+            If Len(DrameVioSupport_get_MicrosoftOfficeVersion) > 0 Then
+                DrameVioSupport_get_MicrosoftOfficeVersion = DrameVioSupport_get_MicrosoftOfficeVersion & ",2000"
             Else
-                RockCADSupport_get_MicrosoftOfficeVersion = "2000"
+                DrameVioSupport_get_MicrosoftOfficeVersion = "2000"
             End If
         End If
-        If clsRegistry.RockCADSupport_regGet_KeyExist(Microsoft.Win32.Registry.LocalMachine, strPrimaryRegField & "8.0" & strCommonSubfield) Then
-            If Len(RockCADSupport_get_MicrosoftOfficeVersion) > 0 Then
-                RockCADSupport_get_MicrosoftOfficeVersion = RockCADSupport_get_MicrosoftOfficeVersion & ",97"
+        If clsRegistry.DrameVioSupport_regGet_KeyExist(Microsoft.Win32.Registry.LocalMachine, strPrimaryRegField & "8.0" & strCommonSubfield) Then
+            If Len(DrameVioSupport_get_MicrosoftOfficeVersion) > 0 Then
+                DrameVioSupport_get_MicrosoftOfficeVersion = DrameVioSupport_get_MicrosoftOfficeVersion & ",97"
             Else
-                RockCADSupport_get_MicrosoftOfficeVersion = "97"
+                DrameVioSupport_get_MicrosoftOfficeVersion = "97"
             End If
         End If
     End Function
@@ -361,7 +361,7 @@ Public NotInheritable Class clsSystemInfo
     ''' The result is the year times 1000 plus the day of the year. For example, 1 Feb 2024 gives
     ''' 2024032 and 31 Dec 2024 gives 2024366.
     ''' </summary>
-    Public Shared Function RockCADSupport_Date2Julian(ByVal objDate As Date) As Integer
+    Public Shared Function DrameVioSupport_Date2Julian(ByVal objDate As Date) As Integer
         'Takes a date and returns a Julian date.
         Dim strYear As String
         Dim strDate As String
@@ -370,7 +370,7 @@ Public NotInheritable Class clsSystemInfo
         ' orders read it the same. Adding 1 makes 1 January day 001.
         strDate = Format(DateDiff(DateInterval.Day, "01/01/" & strYear, objDate) + 1, "000")
         ' The largest possible value, 9999366, fits easily in an Integer.
-        RockCADSupport_Date2Julian = CInt(strYear & strDate)
+        DrameVioSupport_Date2Julian = CInt(strYear & strDate)
     End Function
 
 
@@ -378,22 +378,22 @@ Public NotInheritable Class clsSystemInfo
     ''' Only the first resolved address is returned. The resolver decides the order, and the first
     ''' entry may be an IPv6 address rather than IPv4.
     ''' </summary>
-    Public Shared Function RockCADSupport_GetIpAddrString() As String
+    Public Shared Function DrameVioSupport_GetIpAddrString() As String
 
         'sets at Values(0)...
         Dim IpEntry As System.Net.IPHostEntry
         IpEntry = System.Net.Dns.GetHostEntry(GetHostName)
-        RockCADSupport_GetIpAddrString = IpEntry.AddressList.GetValue(0).ToString
+        DrameVioSupport_GetIpAddrString = IpEntry.AddressList.GetValue(0).ToString
 
     End Function
 
     ''' <summary>
-    ''' Unlike RockCADSupport_get_MicrosoftOfficeVersion, this compares only the newest installed
+    ''' Unlike DrameVioSupport_get_MicrosoftOfficeVersion, this compares only the newest installed
     ''' version. vers_find is a comma list such as "2003,2007", and entries must match exactly, so
     ''' "2003, 2007" never matches 2007 because of the space. The answer is the text "True" or
     ''' "False".
     ''' </summary>
-    Public Shared Function RockCADSupport_Office_vers(ByRef vers_find As String) As String
+    Public Shared Function DrameVioSupport_Office_vers(ByRef vers_find As String) As String
         'Takes a string containing the version numbers to be checked based
         'on the registry reading above and then checking against what is
         'currently installed.
@@ -412,15 +412,15 @@ Public NotInheritable Class clsSystemInfo
         Const strCommonSubfield As String = "\Common\InstallRoot"
 
         'check whether we have the values in the registry
-        If clsRegistry.RockCADSupport_regGet_KeyExist(Microsoft.Win32.Registry.LocalMachine, strPrimaryRegField & "12.0" & strCommonSubfield) Then
+        If clsRegistry.DrameVioSupport_regGet_KeyExist(Microsoft.Win32.Registry.LocalMachine, strPrimaryRegField & "12.0" & strCommonSubfield) Then
             strCurrentVersion = "2007"
-        ElseIf clsRegistry.RockCADSupport_regGet_KeyExist(Microsoft.Win32.Registry.LocalMachine, strPrimaryRegField & "11.0" & strCommonSubfield) Then
+        ElseIf clsRegistry.DrameVioSupport_regGet_KeyExist(Microsoft.Win32.Registry.LocalMachine, strPrimaryRegField & "11.0" & strCommonSubfield) Then
             strCurrentVersion = "2003"
-        ElseIf clsRegistry.RockCADSupport_regGet_KeyExist(Microsoft.Win32.Registry.LocalMachine, strPrimaryRegField & "10.0" & strCommonSubfield) Then
+        ElseIf clsRegistry.DrameVioSupport_regGet_KeyExist(Microsoft.Win32.Registry.LocalMachine, strPrimaryRegField & "10.0" & strCommonSubfield) Then
             strCurrentVersion = "2002"
-        ElseIf clsRegistry.RockCADSupport_regGet_KeyExist(Microsoft.Win32.Registry.LocalMachine, strPrimaryRegField & "9.0" & strCommonSubfield) Then
+        ElseIf clsRegistry.DrameVioSupport_regGet_KeyExist(Microsoft.Win32.Registry.LocalMachine, strPrimaryRegField & "9.0" & strCommonSubfield) Then
             strCurrentVersion = "2000"
-        ElseIf clsRegistry.RockCADSupport_regGet_KeyExist(Microsoft.Win32.Registry.LocalMachine, strPrimaryRegField & "8.0" & strCommonSubfield) Then
+        ElseIf clsRegistry.DrameVioSupport_regGet_KeyExist(Microsoft.Win32.Registry.LocalMachine, strPrimaryRegField & "8.0" & strCommonSubfield) Then
             strCurrentVersion = "97"
         Else
             ' With no Office key found the version becomes "0", so a vers_find containing "0"
@@ -440,7 +440,7 @@ Public NotInheritable Class clsSystemInfo
             End If
         Next
 
-        RockCADSupport_Office_vers = strReturn
+        DrameVioSupport_Office_vers = strReturn
     End Function
 
     ''' <summary>
@@ -449,7 +449,7 @@ Public NotInheritable Class clsSystemInfo
     ''' <param name="strFullFilename">The file to read.</param>
     ''' <remarks>This function will show the user a messageBox if they wish to wait for an additional period if
     ''' the time taken is longer than passed to the routine.</remarks>
-    Public Shared Sub RockCADSupport_FileReadyToRead(ByVal strFullFilename As String, ByVal intWaitTimeMilliseconds As Integer)
+    Public Shared Sub DrameVioSupport_FileReadyToRead(ByVal strFullFilename As String, ByVal intWaitTimeMilliseconds As Integer)
         'this is from MSDN...
 
         Dim intCounter As Integer = 0
@@ -472,12 +472,12 @@ Public NotInheritable Class clsSystemInfo
             End Try
         End While
 
-        intReturn = clsMessaging.RockCADSupport_YesNoCancel("Timeout waiting for file to finish writing '" & strFullFilename & "' would you like to wait for longer?", True)
+        intReturn = clsMessaging.DrameVioSupport_YesNoCancel("Timeout waiting for file to finish writing '" & strFullFilename & "' would you like to wait for longer?", True)
         If intReturn = vbYes Then
             ' Each Yes starts a new full wait through recursion. The Sub returns the same way
             ' whether the file became ready or the user stopped, so callers cannot tell which
             ' happened.
-            RockCADSupport_FileReadyToRead(strFullFilename, intWaitTimeMilliseconds)
+            DrameVioSupport_FileReadyToRead(strFullFilename, intWaitTimeMilliseconds)
         End If
 
     End Sub

@@ -32,8 +32,8 @@ Public NotInheritable Class glCommonLicense
     Public Shared strPublicLicenseExpiry As String
 
     ' Settings
-    Public Shared strPublicProductNameEncript As String = clsEncript.RockCADSupport_Encrypt("StrucPLUS", passPhraseVisible, saltValue, hashAlgorithm, passwordIterations, initVector, keySize)
-    Public Shared strPublicTodayEncript As String = clsEncript.RockCADSupport_Encrypt(CStr(clsSystemInfo.RockCADSupport_Date2Julian(Today)), passPhraseVisible, saltValue, hashAlgorithm, passwordIterations, initVector, keySize)
+    Public Shared strPublicProductNameEncript As String = clsEncript.DrameVioSupport_Encrypt("StrucPLUS", passPhraseVisible, saltValue, hashAlgorithm, passwordIterations, initVector, keySize)
+    Public Shared strPublicTodayEncript As String = clsEncript.DrameVioSupport_Encrypt(CStr(clsSystemInfo.DrameVioSupport_Date2Julian(Today)), passPhraseVisible, saltValue, hashAlgorithm, passwordIterations, initVector, keySize)
 
     Public Const passPhraseVisible As String = "PASSPHRASE_VISIBLE_PLACEHOLDER"
     Public Const passPhraseNonVisible As String = "PASSPHRASE_NONVISIBLE_PLACEHOLDER"

@@ -45,11 +45,11 @@ Public Class InputBoxInteger
 
     Private Sub InputBoxInteger_FormClosing(sender As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing
         ' Size is saved on every close path: OK, Close and Escape.
-        clsForms.RockCADSupport_SaveFormSize(Me, False)
+        clsForms.DrameVioSupport_SaveFormSize(Me, False)
     End Sub
 
     Private Sub InputBoxInteger_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        clsForms.RockCADSupport_SetFormSize(Me, False)
+        clsForms.DrameVioSupport_SetFormSize(Me, False)
         ' Run on load so the starting value sets OK and the warning before any key is pressed.
         InputBoxInteger_mode()
     End Sub

@@ -6,7 +6,7 @@ Imports Autodesk.AutoCAD.DatabaseServices
 Imports Autodesk.AutoCAD.Geometry
 
 Public NotInheritable Class InputBoxIntegerHelper
-    Public Shared Function RockCADSupport_InputBoxWithCancelInteger(objView As IWin32Window, strTitle As String, strText As String, Optional intDefault As Integer = 1, Optional bolAllowZero As Boolean = False) As Integer
+    Public Shared Function DrameVioSupport_InputBoxWithCancelInteger(objView As IWin32Window, strTitle As String, strText As String, Optional intDefault As Integer = 1, Optional bolAllowZero As Boolean = False) As Integer
         ' Returns the value on OK, and 0 on cancel or error, so 0 also means cancelled unless zero
         ' is allowed.
         Try
@@ -41,7 +41,7 @@ Public NotInheritable Class InputBoxIntegerHelper
             End If
 
         Catch ex As System.Exception
-            clsError.RockCADSupport_Exception(ex, "", 0)
+            clsError.DrameVioSupport_Exception(ex, "", 0)
         End Try
     End Function
 End Class

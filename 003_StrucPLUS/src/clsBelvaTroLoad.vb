@@ -17,20 +17,20 @@ Public NotInheritable Class clsBelvaTroLoad
         Try
 
             '§ Get base file name ignoring extension
-            Dim strFile_Name As String = clsFileAndFolder.RockCADSupport_FileNameBaseOnly(strLispFileName)
+            Dim strFile_Name As String = clsFileAndFolder.DrameVioSupport_FileNameBaseOnly(strLispFileName)
 
             '§ Construct full name for compiled version (e.g. .FAS)
-            Dim strFullFileNameFasRaw As String = clsFileAndFolder.RockCADSupport_TrailingSlash(strFolder) & strFile_Name & ".fas"
+            Dim strFullFileNameFasRaw As String = clsFileAndFolder.DrameVioSupport_TrailingSlash(strFolder) & strFile_Name & ".fas"
             Dim strFullFileNameFasClean As String = Nothing
             ' A compiled .fas in the folder wins over the .lsp source; the .lsp is only tried when
             ' no .fas exists.
-            If clsFileAndFolder.RockCADSupport_FileExists(strFullFileNameFasRaw, False) Then
+            If clsFileAndFolder.DrameVioSupport_FileExists(strFullFileNameFasRaw, False) Then
                 strFullFileNameFasClean = strFullFileNameFasRaw
             Else
 
                 '§ Construct full name for LSP version
-                Dim strFullFileNameLspRaw As String = clsFileAndFolder.RockCADSupport_TrailingSlash(strFolder) & strFile_Name & ".lsp"
-                If clsFileAndFolder.RockCADSupport_FileExists(strFullFileNameLspRaw, False) Then
+                Dim strFullFileNameLspRaw As String = clsFileAndFolder.DrameVioSupport_TrailingSlash(strFolder) & strFile_Name & ".lsp"
+                If clsFileAndFolder.DrameVioSupport_FileExists(strFullFileNameLspRaw, False) Then
                     strFullFileNameFasClean = strFullFileNameLspRaw
                 End If
             End If
@@ -49,7 +49,7 @@ Public NotInheritable Class clsBelvaTroLoad
                 clsBelvaTroMessaging.BelvaTro_Prompt("..Cannot load lisp file from dll " & Chr(39) & strLispFileName & Chr(39) & " Module may be missing...Folder " & Chr(39) & strFolder & Chr(39) & "...")
             End If
         Catch ex As System.Exception
-            clsError.RockCADSupport_Exception(ex, "", 0)
+            clsError.DrameVioSupport_Exception(ex, "", 0)
         End Try
     End Sub
     
@@ -60,7 +60,7 @@ Public NotInheritable Class clsBelvaTroLoad
             clsBelvaTroMessaging.BelvaTro_Prompt("Loading " & strArxFullFileName)
             SystemObjects.DynamicLinker.LoadModule(strArxFullFileName, False, False)
         Catch ex As System.Exception
-            clsError.RockCADSupport_Exception(ex, "", 0)
+            clsError.DrameVioSupport_Exception(ex, "", 0)
         End Try
     End Sub
 

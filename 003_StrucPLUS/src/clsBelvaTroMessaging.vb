@@ -19,7 +19,7 @@ Public NotInheritable Class clsBelvaTroMessaging
                 acDoc.Editor.WriteMessage(vbCrLf & strPrompt)
             End If
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
-            clsError.RockCADSupport_Exception(ex, "", 0)
+            clsError.DrameVioSupport_Exception(ex, "", 0)
         End Try
     End Sub
 
@@ -33,7 +33,7 @@ Public NotInheritable Class clsBelvaTroMessaging
                 acDoc.Editor.WriteMessage(strPrompt)
             End If
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
-            clsError.RockCADSupport_Exception(ex, "", 0)
+            clsError.DrameVioSupport_Exception(ex, "", 0)
         End Try
     End Sub
      ''' <summary>
@@ -41,6 +41,6 @@ Public NotInheritable Class clsBelvaTroMessaging
      ''' </summary>
      Public Shared Sub BelvaTro_MsgBox_Prompt(strPrompt As String)
         BelvaTro_Prompt(strPrompt)
-        clsMessaging.RockCADSupport_MsgBox(strPrompt)
+        clsMessaging.DrameVioSupport_MsgBox(strPrompt)
     End Sub
 End Class

@@ -20,7 +20,7 @@ Public Class clsBelvaTroSystem
         Try
             Return Core.Application.GetSystemVariable(strVariableName)
         Catch ex As System.Exception
-            If Not IsNothing(strVariableName) Then clsError.RockCADSupport_Exception(ex, strVariableName, 0)
+            If Not IsNothing(strVariableName) Then clsError.DrameVioSupport_Exception(ex, strVariableName, 0)
         End Try
         Return Nothing
     End Function
@@ -30,10 +30,10 @@ Public Class clsBelvaTroSystem
             Core.Application.SetSystemVariable(strVariableName, objValue)
         Catch ex As System.Exception
             ' The value goes into the error text only when both name and value are present.
-            If clsOperators.RockCADSupport_NotNothingNotEmpty(strVariableName) And clsOperators.RockCADSupport_NotNothingNotEmpty(objValue) Then
-                clsError.RockCADSupport_Exception(ex, strVariableName & "|" & objValue.ToString, 0)
+            If clsOperators.DrameVioSupport_NotNothingNotEmpty(strVariableName) And clsOperators.DrameVioSupport_NotNothingNotEmpty(objValue) Then
+                clsError.DrameVioSupport_Exception(ex, strVariableName & "|" & objValue.ToString, 0)
             Else
-                clsError.RockCADSupport_Exception(ex, "", 0)
+                clsError.DrameVioSupport_Exception(ex, "", 0)
             End If
 
         End Try
@@ -46,7 +46,7 @@ Public Class clsBelvaTroSystem
             Dim strPlatformVersion As String = Core.Application.Version.Major.ToString & "." & Core.Application.Version.Minor.ToString
             Return CDbl(strPlatformVersion)
         Catch ex As System.Exception
-            clsError.RockCADSupport_Exception(ex, "", 0)
+            clsError.DrameVioSupport_Exception(ex, "", 0)
         End Try
     End Function
 

@@ -17,10 +17,10 @@ Public Class clsBelvaTroTrustedPaths
         Dim strPrompt As String = "The following folders have been added to AutoCAD trusted paths:" & vbCr & vbCr
         Dim n As Integer = 0
         For Each strPath As String In strListOfPaths
-            If clsFileAndFolder.RockCADSupport_FolderExists(strPath, False, "") Then
+            If clsFileAndFolder.DrameVioSupport_FolderExists(strPath, False, "") Then
 
                 Dim bolExists As Boolean = False
-                strPath = clsFileAndFolder.RockCADSupport_TrailingSlashNo(strPath)
+                strPath = clsFileAndFolder.DrameVioSupport_TrailingSlashNo(strPath)
 
                 ' Read again for every folder, so one added earlier in this loop is seen and input
                 ' duplicates are added once.
@@ -31,7 +31,7 @@ Public Class clsBelvaTroTrustedPaths
                     ' Pieces of 0 or 1 character, such as the empty piece from a doubled ';', are
                     ' ignored.
                     If Len(strCurrentTrustedPath) > 1 Then
-                        strCurrentTrustedPath = clsFileAndFolder.RockCADSupport_TrailingSlashNo(strCurrentTrustedPath)
+                        strCurrentTrustedPath = clsFileAndFolder.DrameVioSupport_TrailingSlashNo(strCurrentTrustedPath)
                         ' Compared without trailing slash and ignoring case, so C:\A\ and c:\a
                         ' match.
                         If strCurrentTrustedPath.ToLower.Equals(strPath.ToLower) Then

@@ -12,9 +12,9 @@ Public Class clsLicenseLorsaFen
             ' returns False, so a failure during setup refuses the command.
             Call glCompany.DorleRex_SetGlobals()
 
-            Call clsLicense.RockCADSupport_License_GetLicenseType()
+            Call clsLicense.DrameVioSupport_License_GetLicenseType()
 
-            Select Case clsLicense.RockCADSupport_License_CheckLicense(strCommand, "DorleRex", bolShowMessage, False, objForm, objTestingListBox)
+            Select Case clsLicense.DrameVioSupport_License_CheckLicense(strCommand, "DorleRex", bolShowMessage, False, objForm, objTestingListBox)
                 Case True
                     Return True
                 Case Else
@@ -22,7 +22,7 @@ Public Class clsLicenseLorsaFen
             End Select
 
         Catch ex As System.Exception
-            clsError.RockCADSupport_Exception(ex, "", 0)
+            clsError.DrameVioSupport_Exception(ex, "", 0)
         End Try
         Return False
     End Function

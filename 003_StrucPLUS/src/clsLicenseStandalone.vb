@@ -16,24 +16,24 @@ Public Class clsLicenseStandalone
     ' 
     '§ Check licenses
     ' 
-    Public Shared Function RockCADSupport_License_StandaloneCheckLicenseKey(Optional StandaloneAccessCode As String = "", Optional bolShowMessage As Boolean = False) As Boolean
+    Public Shared Function DrameVioSupport_License_StandaloneCheckLicenseKey(Optional StandaloneAccessCode As String = "", Optional bolShowMessage As Boolean = False) As Boolean
         ' Checks product, release, disk serial and expiry in that order; the first failure returns
         ' False, with a message box only when bolShowMessage is True.
         Try
             Dim bolOkay As Boolean = True
             ' An empty argument means the stored code is read from the licence file.
-            If StandaloneAccessCode = "" Then StandaloneAccessCode = clsSetting.RockCADSupport_GetFromTXT(glCommonLicense.strPublicLicenseFile, "License Information", "StandaloneAccessCode", Nothing)
+            If StandaloneAccessCode = "" Then StandaloneAccessCode = clsSetting.DrameVioSupport_GetFromTXT(glCommonLicense.strPublicLicenseFile, "License Information", "StandaloneAccessCode", Nothing)
 
-            If Not clsOperators.RockCADSupport_NotNothingNotEmpty(StandaloneAccessCode) Then
-                If bolShowMessage = True Then clsMessaging.RockCADSupport_MsgBox("Invalid standalone access code. Standalone access code empty..." & vbCr & vbCr &
+            If Not clsOperators.DrameVioSupport_NotNothingNotEmpty(StandaloneAccessCode) Then
+                If bolShowMessage = True Then clsMessaging.DrameVioSupport_MsgBox("Invalid standalone access code. Standalone access code empty..." & vbCr & vbCr &
                             "Please register and obtain your access code soon.." & vbCr &
                             "Contact DorleRex in case of any problems...")
                 Return False
             End If
 
-            Dim strKey As String = clsEncript.RockCADSupport_Decrypt(StandaloneAccessCode, "PASSPHRASE_PLACEHOLDER", "SALT_PLACEHOLDER", "SHA1", 2, "IV_PLACEHOLDER16", 256)
+            Dim strKey As String = clsEncript.DrameVioSupport_Decrypt(StandaloneAccessCode, "PASSPHRASE_PLACEHOLDER", "SALT_PLACEHOLDER", "SHA1", 2, "IV_PLACEHOLDER16", 256)
             If strKey Is Nothing Then
-                If bolShowMessage = True Then clsMessaging.RockCADSupport_MsgBox("Invalid standalone access code..." & vbCr & vbCr &
+                If bolShowMessage = True Then clsMessaging.DrameVioSupport_MsgBox("Invalid standalone access code..." & vbCr & vbCr &
                             "Please register and obtain your access code soon.." & vbCr &
                             "Contact DorleRex in case of any problems...")
                 Return False
@@ -45,7 +45,7 @@ Public Class clsLicenseStandalone
             strLicenseInfo = Split(strKey, "|")
             Select Case strLicenseInfo.Length
                 Case Is < 3
-                    If bolShowMessage = True Then clsMessaging.RockCADSupport_MsgBox("Invalid standalone access code. Length..." & strLicenseInfo.Length.ToString & vbCr & vbCr &
+                    If bolShowMessage = True Then clsMessaging.DrameVioSupport_MsgBox("Invalid standalone access code. Length..." & strLicenseInfo.Length.ToString & vbCr & vbCr &
                             "Please register and obtain your access code soon.." & vbCr &
                             "Contact DorleRex in case of any problems...")
                     Return False
@@ -60,7 +60,7 @@ Public Class clsLicenseStandalone
             ' Contains, not equals, ignoring case: the feature field only has to include the
             ' product name.
             If Not strPublicLicenseFeature.ToLower.Contains("StrucPLUS".ToLower) Then
-                If bolShowMessage = True Then clsMessaging.RockCADSupport_MsgBox("Invalid standalone access code. Feature. '" & strPublicLicenseFeature & "'..." & vbCr & vbCr &
+                If bolShowMessage = True Then clsMessaging.DrameVioSupport_MsgBox("Invalid standalone access code. Feature. '" & strPublicLicenseFeature & "'..." & vbCr & vbCr &
                             "Please register and obtain your access code soon.." & vbCr &
                             "Contact DorleRex in case of any problems...")
                 Return False
@@ -69,7 +69,7 @@ Public Class clsLicenseStandalone
             ' The release field passes if it contains this release's year or ALL, in any case.
             If Not strPublicLicenseRelease.ToLower.Contains("2021".ToLower) Then
                 If Not strPublicLicenseRelease.ToLower.Contains("ALL".ToLower) Then
-                    If bolShowMessage = True Then clsMessaging.RockCADSupport_MsgBox("Invalid standalone access code. Release year. '" & strPublicLicenseRelease & "'..." & vbCr & vbCr &
+                    If bolShowMessage = True Then clsMessaging.DrameVioSupport_MsgBox("Invalid standalone access code. Release year. '" & strPublicLicenseRelease & "'..." & vbCr & vbCr &
                                 "Please register and obtain your access code soon.." & vbCr &
                                 "Contact DorleRex in case of any problems...")
                     Return False
@@ -77,8 +77,8 @@ Public Class clsLicenseStandalone
             End If
 
             ' The stored serial only has to contain the serial of drive C:, ignoring case.
-            If Not strPublicLicenseHardDrive.ToLower.Contains(clsSystemInfo.RockCADSupport_GetHardDriveSerialNumber("C:").ToLower) Then
-                If bolShowMessage = True Then clsMessaging.RockCADSupport_MsgBox("Invalid standalone access code. Hard drive serial number. '" & clsSystemInfo.RockCADSupport_GetHardDriveSerialNumber("C:") & "' '" & strPublicLicenseHardDrive & "'..." & vbCr & vbCr &
+            If Not strPublicLicenseHardDrive.ToLower.Contains(clsSystemInfo.DrameVioSupport_GetHardDriveSerialNumber("C:").ToLower) Then
+                If bolShowMessage = True Then clsMessaging.DrameVioSupport_MsgBox("Invalid standalone access code. Hard drive serial number. '" & clsSystemInfo.DrameVioSupport_GetHardDriveSerialNumber("C:") & "' '" & strPublicLicenseHardDrive & "'..." & vbCr & vbCr &
                             "Please register and obtain your access code soon.." & vbCr &
                             "Contact DorleRex in case of any problems...")
                 Return False
@@ -94,7 +94,7 @@ Public Class clsLicenseStandalone
                 Dim intDaysLeft As Integer = CInt((dateExpiry - dateNow).TotalDays)
                 ' The expiry day itself still passes; refusal starts the day after.
                 If dateNow > dateExpiry Then 'expired
-                    If bolShowMessage = True Then clsMessaging.RockCADSupport_MsgBox("Standalone access code expired. '" & glCommonLicense.strPublicLicenseExpiry & "'..." & vbCr & vbCr &
+                    If bolShowMessage = True Then clsMessaging.DrameVioSupport_MsgBox("Standalone access code expired. '" & glCommonLicense.strPublicLicenseExpiry & "'..." & vbCr & vbCr &
                                 "Please register and obtain your access code soon.." & vbCr &
                                 "Contact DorleRex in case of any problems...")
                     Return False
@@ -105,23 +105,23 @@ Public Class clsLicenseStandalone
                     Dim strDays As String = "in " & CStr(intDaysLeft) & " days"
                     If intDaysLeft = 1 Then strDays = "in 1 day"
                     If intDaysLeft = 0 Then strDays = "today!"
-                    clsSetting.RockCADSupport_RunOnce("...Your Standalone License expires " & strDays & vbCr &
+                    clsSetting.DrameVioSupport_RunOnce("...Your Standalone License expires " & strDays & vbCr &
                                                       "Expiry: " & glCommonLicense.strPublicLicenseExpiry & vbCr &
                                                       "...Please contact DorleRex for license renewal...",
                                                       "StandaloneLicenseReminder",
-                                                      CStr(clsSystemInfo.RockCADSupport_Date2Julian(Today)))
+                                                      CStr(clsSystemInfo.DrameVioSupport_Date2Julian(Today)))
                 End If
 
             Else : glCommonLicense.strPublicLicenseExpiry = "Unlimited"
             End If
 
-            If bolShowMessage = True Then clsMessaging.RockCADSupport_MsgBox("...Thank you for licensing StrucPLUS...")
+            If bolShowMessage = True Then clsMessaging.DrameVioSupport_MsgBox("...Thank you for licensing StrucPLUS...")
 
             Return True
 
         Catch ex As System.Exception
             ' Any exception, e.g. in decrypting or reading the disk serial, refuses the licence.
-            clsError.RockCADSupport_Exception(ex, "", 0)
+            clsError.DrameVioSupport_Exception(ex, "", 0)
             Return False
         End Try
     End Function

@@ -17,7 +17,7 @@ Public NotInheritable Class clsStrucPLUSLicense
         If myArrayOfLispArgs.Length = 1 Then
             Dim myTypedValueArgument As TypedValue = CType(myArrayOfLispArgs.GetValue(0), TypedValue)
             Dim strArgument1 As String = CType(myTypedValueArgument.Value, String)
-            If clsLicenseLorsaFen.DorleRex(strArgument1, clsForms.RockCADSupport_FormGetCurrentProcessWindowHandle, False, Nothing) Then
+            If clsLicenseLorsaFen.DorleRex(strArgument1, clsForms.DrameVioSupport_FormGetCurrentProcessWindowHandle, False, Nothing) Then
                 Return True
             End If
             Return False
@@ -32,7 +32,7 @@ Public NotInheritable Class clsStrucPLUSLicense
     Public Function AccessCode_dotNet(myLispArgs As ResultBuffer) As Boolean
         Dim blnUseAccessCode As Boolean = True
         Dim blnDorleRexSuppression As Boolean = False
-        If clsLicense.RockCADSupport_License_LicenseManager("AccessCode_dotNet", clsForms.RockCADSupport_FormGetCurrentProcessWindowHandle, blnUseAccessCode, blnDorleRexSuppression) Then
+        If clsLicense.DrameVioSupport_License_LicenseManager("AccessCode_dotNet", clsForms.DrameVioSupport_FormGetCurrentProcessWindowHandle, blnUseAccessCode, blnDorleRexSuppression) Then
             Return True
         End If
         Return False
@@ -42,7 +42,7 @@ Public NotInheritable Class clsStrucPLUSLicense
     <LispFunction("UserLicenseDetails_dotNet")>
     Public Function UserLicenseDetails_dotNet(myLispArgs As ResultBuffer) As Boolean
         Dim mySelectForm As New UserLicenseDetails
-        If mySelectForm.ShowDialog(CType(clsForms.RockCADSupport_FormGetCurrentProcessWindowHandle, IWin32Window)) = DialogResult.OK Then
+        If mySelectForm.ShowDialog(CType(clsForms.DrameVioSupport_FormGetCurrentProcessWindowHandle, IWin32Window)) = DialogResult.OK Then
             Return True
         End If
         Return False

@@ -18,7 +18,7 @@ NotInheritable Public Class clsStrucPLUSLoadFromDLL
         Try
             Dim thisAssembly As Assembly = System.Reflection.Assembly.GetExecutingAssembly()
             Dim strPathAssembly As String = thisAssembly.Location
-            Dim strFile As String = clsFileAndFolder.RockCADSupport_GetFile(strPathAssembly)
+            Dim strFile As String = clsFileAndFolder.DrameVioSupport_GetFile(strPathAssembly)
             Dim strMsg1 As String = Replace(thisAssembly.FullName, strFile, "")
             clsBelvaTroMessaging.BelvaTro_Prompt(strPathAssembly & ". " & strMsg1 & ". " & "Event DocumentActivated...")
 
@@ -48,7 +48,7 @@ NotInheritable Public Class clsStrucPLUSLoadFromDLL
             End If
 
         Catch myException As Autodesk.AutoCAD.Runtime.Exception
-            Call clsError.RockCADSupport_Exception(myException, "", 0)
+            Call clsError.DrameVioSupport_Exception(myException, "", 0)
         End Try
     End Sub
 

@@ -5,8 +5,8 @@ Public NotInheritable Class glCommonLicense
 
     Public Shared strPublicLicenseFolder As String = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\" & "CAD International"
     Public Shared strPublicLicenseFile As String = strPublicLicenseFolder & "\RockCAD-License.txt"
-    Public Shared strPublicProductNameEncript As String = clsEncript.RockCADSupport_Encrypt("StrucPLUS", passPhraseVisible, saltValue, hashAlgorithm, passwordIterations, initVector, keySize)
-    Public Shared strPublicTodayEncript As String = clsEncript.RockCADSupport_Encrypt(CStr(clsSystemInfo.RockCADSupport_Date2Julian(Today)), passPhraseVisible, saltValue, hashAlgorithm, passwordIterations, initVector, keySize)
+    Public Shared strPublicProductNameEncript As String = clsEncript.DrameVioSupport_Encrypt("StrucPLUS", passPhraseVisible, saltValue, hashAlgorithm, passwordIterations, initVector, keySize)
+    Public Shared strPublicTodayEncript As String = clsEncript.DrameVioSupport_Encrypt(CStr(clsSystemInfo.DrameVioSupport_Date2Julian(Today)), passPhraseVisible, saltValue, hashAlgorithm, passwordIterations, initVector, keySize)
     Public Shared strPublicLicenseType As String
     Public Shared strPublicLicenseUserName As String
     Public Shared strPublicLicenseUserCompanyName As String

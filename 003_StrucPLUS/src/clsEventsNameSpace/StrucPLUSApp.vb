@@ -35,7 +35,7 @@ Namespace clsEventsNameSpace
                 AddHandler Application.DocumentManager.DocumentCreated, AddressOf clsStrucPLUSLoadFromDLL.StrucPLUS_Event_Application_DocumentCreated
                 If myDocument IsNot Nothing Then clsStrucPLUSLoadFromDLL.StrucPLUS_LoadFromDLL(myDocument)
             Catch ex As System.Exception
-                clsError.RockCADSupport_Exception(ex, "", 0)
+                clsError.DrameVioSupport_Exception(ex, "", 0)
             End Try
         End Sub
 
@@ -55,7 +55,7 @@ Namespace clsEventsNameSpace
 
         Public Shared Sub StrucPLUS_app_BeginQuit_dotNetEvent(sender As Object, e As EventArgs)
             'Remove Network License File
-            clsLicenseNetwork.RockCADSupport_License_NetworkRemoveLicenseFileIfLastApp()
+            clsLicenseNetwork.DrameVioSupport_License_NetworkRemoveLicenseFileIfLastApp()
         End Sub
 
     End Class
