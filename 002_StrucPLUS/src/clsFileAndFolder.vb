@@ -303,10 +303,10 @@ Public NotInheritable Class clsFileAndFolder
     Public Shared Function DrameVioSupport_GetPath(strFileName As String) As String
         Try
 
-            ' Only backslashes split the path. "C:\a\b.dwg" gives "C:\a" and "C:\b.dwg" gives
-            ' "C:", both without a trailing backslash. A string with no backslash is returned
-            ' whole.
-            Dim intPosition As Integer = strFileName.LastIndexOf("\")
+            ' Backslashes and forward slashes split the path. "C:\a\b.dwg" gives "C:\a" and
+            ' "C:\b.dwg" gives "C:", both without a trailing separator. A string with no separator
+            ' is returned whole.
+            Dim intPosition As Integer = strFileName.LastIndexOfAny({"\"c, "/"c})
             If intPosition >= 0 Then
                 Dim strFilePath As String = strFileName.Substring(0, intPosition)
                 Return strFilePath
