@@ -1,0 +1,38 @@
+Imports System.Reflection
+Imports System.Windows.Forms
+
+''' <summary>
+''' Answers the dialogs that the code under test opens, as a user would: a message box is read and
+''' closed; another form is handed to the test's own handler. A WinForms timer on the test's thread
+''' fires inside the dialog's modal loop.
+''' </summary>
+Public NotInheritable Class FormDriver
+    Implements IDisposable
+
+    Public ReadOnly Messages As New List(Of String)
+    Private ReadOnly objTimer As New Timer With {.Interval = 100}
+    Private ReadOnly objHandler As Action(Of Form)
+
+    Public Sub New(Optional ByVal handler As Action(Of Form) = Nothing)
+        objHandler = handler
+        AddHandler objTimer.Tick, AddressOf Tick
+        objTimer.Start()
+    End Sub
+
+    Private Sub Tick(ByVal sender As Object, ByVal e As EventArgs)
+        For Each objForm As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            If Not objForm.Visible Then Continue For
+            Dim objText As FieldInfo = objForm.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+            If objText IsNot Nothing Then
+                Messages.Add(CStr(objText.GetValue(objForm)))
+                objForm.Close()
+            ElseIf objHandler IsNot Nothing Then
+                objHandler(objForm)
+            End If
+        Next
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        objTimer.Dispose()
+    End Sub
+End Class
