@@ -3,10 +3,11 @@
 # Ends with the line "N passed, N failed"; exits non-zero when a build or a test fails.
 set -u
 cd "$(dirname "$0")"
-projects="stubs/Bricscad/Bricscad.vbproj 001_InstallStrucPLUS/src/InstallStrucPLUS.vbproj"
-tests="tests/InstallerTests/InstallerTests.vbproj:build/tests/installer/Install/InstallerTests.dll"
+projects="stubs/Bricscad/Bricscad.vbproj 001_InstallStrucPLUS/src/InstallStrucPLUS.vbproj 002_StrucPLUS/src/StrucPLUS.vbproj"
+tests="tests/InstallerTests/InstallerTests.vbproj:build/tests/installer/Install/InstallerTests.dll
+tests/BricscadPluginTests/BricscadPluginTests.vbproj:build/tests/bricscad/BricscadPluginTests.dll"
 for p in $projects $(for t in $tests; do echo "${t%%:*}"; done); do
-  dotnet build "$p" -nologo -v q || { echo "build failed: $p"; echo "0 passed, 1 failed"; exit 1; }
+  dotnet build "$p" -nologo -v q -clp:ErrorsOnly || { echo "build failed: $p"; echo "0 passed, 1 failed"; exit 1; }
 done
 runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
 # The tests get a registry (HKCU) of their own.

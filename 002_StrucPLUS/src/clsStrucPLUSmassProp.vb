@@ -40,8 +40,8 @@ Public Class clsStrucPLUSmassProp
             End If
 
             ' Bounding box:
-            Dim strMPRBoundingBoxLowerX As String = ""
-            Dim strMPRBoundingBoxLowerY As String = ""
+            Dim strMPRBoundingBoxLowerX As String = Nothing
+            Dim strMPRBoundingBoxLowerY As String = Nothing
             Dim strMPRBoundingBoxUpperX As String = ""
             Dim strMPRBoundingBoxUpperY As String = ""
             Call ReadMassProp_ExtractDouble(strPublicMPRFile, "Bounding box:", "X:", "Y:", strMPRBoundingBoxLowerX, strMPRBoundingBoxLowerY)
@@ -116,13 +116,17 @@ Public Class clsStrucPLUSmassProp
                     strResult = clsString.DrameVioSupport_FilterText(strResult, strSerachString, Nothing)
                     strResult = Replace(strResult, " ", "")
                     Call clsBelvaTroMessaging.BelvaTro_Prompt("Line:" + strResult)
-                    Dim strNewResult = ""
-                    For Each NextChar As Char In strResult
-                        If Char.IsNumber(NextChar.ToString, 0) = True Then
+                    ' X is the number after strSerachString1 and Y the number after strSerachString2,
+                    ' each read as its leading digits; a missing label leaves its output as it is.
+                    For Each strLabel As String In {strSerachString1, strSerachString2}
+                        Dim strAfterLabel As String = clsString.DrameVioSupport_FilterText(strResult, strLabel, Nothing)
+                        If strAfterLabel Is Nothing Then Continue For
+                        Dim strNewResult = ""
+                        For Each NextChar As Char In strAfterLabel
+                            If Char.IsNumber(NextChar.ToString, 0) = False Then Exit For
                             strNewResult = strNewResult & NextChar.ToString
-                        Else
-                            strMPRBoundingBoxLowerX = strNewResult
-                        End If
+                        Next
+                        If strLabel Is strSerachString1 Then strMPRBoundingBoxLowerX = strNewResult Else strMPRBoundingBoxLowerY = strNewResult
                     Next
                 End If
             End If

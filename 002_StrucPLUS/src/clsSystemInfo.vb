@@ -368,7 +368,7 @@ Public NotInheritable Class clsSystemInfo
         strYear = Format(Year(objDate), "0000")
         ' The "01/01/yyyy" text is parsed with the current culture, but day-first and month-first
         ' orders read it the same. Adding 1 makes 1 January day 001.
-        strDate = Format(DateDiff(DateInterval.Day, "01/01/" & strYear, objDate) + 1, "000")
+        strDate = Format(DateDiff(DateInterval.Day, CDate("01/01/" & strYear), objDate) + 1, "000")
         ' The largest possible value, 9999366, fits easily in an Integer.
         DrameVioSupport_Date2Julian = CInt(strYear & strDate)
     End Function

@@ -22,7 +22,7 @@ Namespace Global.Bricscad.ApplicationServices
     Public Class Document
         Public ReadOnly Property Name As String
         Public ReadOnly Property Editor As New EditorInput.Editor
-        Friend Sub New(ByVal name As String)
+        Public Sub New(ByVal name As String)
             Me.Name = name
         End Sub
         Public Sub SendStringToExecute(ByVal command As String, ByVal activate As Boolean, ByVal wrapUpInactiveDoc As Boolean, ByVal echoCommand As Boolean)
