@@ -34,16 +34,16 @@ Friend Class UserLicenseDetails
         '*
         '**********************************************************************
         '*
-        glCommonLicense.strPublicLicenseUserName = clsForms.DrameVioSupport_FormTextBoxGetAndSave("Software\DorleRex\Common\License", uxUserName, "", "")
-        glCommonLicense.strPublicLicenseUserEmail = clsForms.DrameVioSupport_FormTextBoxGetAndSave("Software\DorleRex\Common\License", uxUserEmail, "", "")
-        glCommonLicense.strPublicLicenseUserCompanyName = clsForms.DrameVioSupport_FormTextBoxGetAndSave("Software\DorleRex\Common\License", uxCompanyName, "", "")
-        glCommonLicense.strPublicLicenseUserAddressLine1 = clsForms.DrameVioSupport_FormTextBoxGetAndSave("Software\DorleRex\Common\License", uxAddressLine1, "", "")
-        glCommonLicense.strPublicLicenseUserAddressLine2 = clsForms.DrameVioSupport_FormTextBoxGetAndSave("Software\DorleRex\Common\License", uxAddressLine2, "", "")
-        glCommonLicense.strPublicLicenseUserAddressCity = clsForms.DrameVioSupport_FormTextBoxGetAndSave("Software\DorleRex\Common\License", uxCity, "", "")
-        glCommonLicense.strPublicLicenseUserAddressState = clsForms.DrameVioSupport_FormTextBoxGetAndSave("Software\DorleRex\Common\License", uxState, "", "")
-        glCommonLicense.strPublicLicenseUserAddressPostCode = clsForms.DrameVioSupport_FormTextBoxGetAndSave("Software\DorleRex\Common\License", uxPostCode, "", "")
-        glCommonLicense.strPublicLicenseUserPhone = clsForms.DrameVioSupport_FormTextBoxGetAndSave("Software\DorleRex\Common\License", uxPhone, "", "")
-        glCommonLicense.strPublicLicenseUserMobile = clsForms.DrameVioSupport_FormTextBoxGetAndSave("Software\DorleRex\Common\License", uxMobile, "", "")
+        glCommonLicense.strPublicLicenseUserName = clsForms.DrameVioSupport_FormTextBoxGetAndSave("Software\CAD International\Common\License", uxUserName, "", "")
+        glCommonLicense.strPublicLicenseUserEmail = clsForms.DrameVioSupport_FormTextBoxGetAndSave("Software\CAD International\Common\License", uxUserEmail, "", "")
+        glCommonLicense.strPublicLicenseUserCompanyName = clsForms.DrameVioSupport_FormTextBoxGetAndSave("Software\CAD International\Common\License", uxCompanyName, "", "")
+        glCommonLicense.strPublicLicenseUserAddressLine1 = clsForms.DrameVioSupport_FormTextBoxGetAndSave("Software\CAD International\Common\License", uxAddressLine1, "", "")
+        glCommonLicense.strPublicLicenseUserAddressLine2 = clsForms.DrameVioSupport_FormTextBoxGetAndSave("Software\CAD International\Common\License", uxAddressLine2, "", "")
+        glCommonLicense.strPublicLicenseUserAddressCity = clsForms.DrameVioSupport_FormTextBoxGetAndSave("Software\CAD International\Common\License", uxCity, "", "")
+        glCommonLicense.strPublicLicenseUserAddressState = clsForms.DrameVioSupport_FormTextBoxGetAndSave("Software\CAD International\Common\License", uxState, "", "")
+        glCommonLicense.strPublicLicenseUserAddressPostCode = clsForms.DrameVioSupport_FormTextBoxGetAndSave("Software\CAD International\Common\License", uxPostCode, "", "")
+        glCommonLicense.strPublicLicenseUserPhone = clsForms.DrameVioSupport_FormTextBoxGetAndSave("Software\CAD International\Common\License", uxPhone, "", "")
+        glCommonLicense.strPublicLicenseUserMobile = clsForms.DrameVioSupport_FormTextBoxGetAndSave("Software\CAD International\Common\License", uxMobile, "", "")
 
     End Sub
 
@@ -78,16 +78,16 @@ Friend Class UserLicenseDetails
         Me.Text = "StrucPLUS(tm) 21.1.0 User license details"
 
         ' Fill the boxes only after the saved position has been applied.
-        Call clsForms.DrameVioSupport_FormTextBoxSet("Software\DorleRex\Common\License", uxUserName, glCommonLicense.strPublicLicenseUserName, "", "")
-        Call clsForms.DrameVioSupport_FormTextBoxSet("Software\DorleRex\Common\License", uxUserEmail, glCommonLicense.strPublicLicenseUserEmail, "", "")
-        Call clsForms.DrameVioSupport_FormTextBoxSet("Software\DorleRex\Common\License", uxCompanyName, glCommonLicense.strPublicLicenseUserCompanyName, "", "")
-        Call clsForms.DrameVioSupport_FormTextBoxSet("Software\DorleRex\Common\License", uxAddressLine1, "", "", "")
-        Call clsForms.DrameVioSupport_FormTextBoxSet("Software\DorleRex\Common\License", uxAddressLine2, "", "", "")
-        Call clsForms.DrameVioSupport_FormTextBoxSet("Software\DorleRex\Common\License", uxCity, "", "", "")
-        Call clsForms.DrameVioSupport_FormTextBoxSet("Software\DorleRex\Common\License", uxState, "", "", "")
-        Call clsForms.DrameVioSupport_FormTextBoxSet("Software\DorleRex\Common\License", uxPostCode, "", "", "")
-        Call clsForms.DrameVioSupport_FormTextBoxSet("Software\DorleRex\Common\License", uxPhone, "", "", "")
-        Call clsForms.DrameVioSupport_FormTextBoxSet("Software\DorleRex\Common\License", uxMobile, "", "", "")
+        Call clsForms.DrameVioSupport_FormTextBoxSet("Software\CAD International\Common\License", uxUserName, glCommonLicense.strPublicLicenseUserName, "", "")
+        Call clsForms.DrameVioSupport_FormTextBoxSet("Software\CAD International\Common\License", uxUserEmail, glCommonLicense.strPublicLicenseUserEmail, "", "")
+        Call clsForms.DrameVioSupport_FormTextBoxSet("Software\CAD International\Common\License", uxCompanyName, glCommonLicense.strPublicLicenseUserCompanyName, "", "")
+        Call clsForms.DrameVioSupport_FormTextBoxSet("Software\CAD International\Common\License", uxAddressLine1, "", "", "")
+        Call clsForms.DrameVioSupport_FormTextBoxSet("Software\CAD International\Common\License", uxAddressLine2, "", "", "")
+        Call clsForms.DrameVioSupport_FormTextBoxSet("Software\CAD International\Common\License", uxCity, "", "", "")
+        Call clsForms.DrameVioSupport_FormTextBoxSet("Software\CAD International\Common\License", uxState, "", "", "")
+        Call clsForms.DrameVioSupport_FormTextBoxSet("Software\CAD International\Common\License", uxPostCode, "", "", "")
+        Call clsForms.DrameVioSupport_FormTextBoxSet("Software\CAD International\Common\License", uxPhone, "", "", "")
+        Call clsForms.DrameVioSupport_FormTextBoxSet("Software\CAD International\Common\License", uxMobile, "", "", "")
 
     End Sub
 

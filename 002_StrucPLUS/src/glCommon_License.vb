@@ -2,7 +2,7 @@ Imports ServerLicensing.ServerLicensing
 
 Public NotInheritable Class glCommonLicense
 
-    Public Const strPublicConstLicenseRegKey = "Software\DorleRex\Common\License"
+    Public Const strPublicConstLicenseRegKey = "Software\CAD International\Common\License"
 
     Public Shared strPublicLicenseFolder As String = System.Environment.GetFolderPath(System.Environment.SpecialFolder.CommonApplicationData) & "\DorleRex"
     Public Shared strPublicLicenseFile As String = strPublicLicenseFolder & "\RockCAD-License.txt"
