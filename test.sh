@@ -14,7 +14,7 @@ runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.conso
 export HOME=$(mktemp -d) MONO_IOMAP=all TEMP=${TEMP:-/tmp} PATH=$PWD/stubs/xdg-open:$PATH
 passed=0; failed=0
 for t in $tests; do
-  out=$(xvfb-run -a mono "$runner" "${t#*:}" -noshadow 2>&1); echo "$out"
+  out=$(xvfb-run -a mono "$runner" "${t#*:}" -noshadow -parallel none 2>&1); echo "$out"
   line=$(echo "$out" | grep -E "Total: [0-9]+" | tail -n 1)
   total=$(echo "$line" | sed -E 's/.*Total: ([0-9]+).*/\1/'); bad=$(echo "$line" | sed -E 's/.*Errors: ([0-9]+), Failed: ([0-9]+).*/\1+\2/')
   [ -n "$line" ] || { total=1; bad=1; }

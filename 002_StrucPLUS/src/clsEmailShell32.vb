@@ -8,7 +8,13 @@ Public NotInheritable Class clsEmailShell32
             If bolNewLineCodeToLineBreak Then
                 strBody = Replace(strBody, "NewLineCode", vbCrLf)
             End If
-            Process.Start("mailto:" & strTo & "?subject=" & Uri.EscapeDataString(strSubject) & "&body=" & Uri.EscapeDataString(strBody))
+            Dim strMailTo As String = "mailto:" & strTo & "?subject=" & Uri.EscapeDataString(strSubject) & "&body=" & Uri.EscapeDataString(strBody)
+            If Environment.OSVersion.Platform = PlatformID.Unix Then
+                ' Mono's shell execute does not hand an address to the desktop's opener: call it.
+                Process.Start("xdg-open", """" & strMailTo & """")
+            Else
+                Process.Start(strMailTo)
+            End If
         Catch ex As Exception
             clsError.DrameVioSupport_Exception(ex, strTo, 0)
         End Try

@@ -3,7 +3,7 @@ Imports Bricscad.ApplicationServices
 Imports Microsoft.Win32
 
 ''' <summary>The plug-in as the BricsCAD stand-in runs it: one open drawing, the command line captured.</summary>
-Public Class BricscadPluginTests
+Public MustInherit Class PluginHost
     Implements IDisposable
 
     Private ReadOnly objCommandLine As New StringWriter
@@ -32,6 +32,10 @@ Public Class BricscadPluginTests
     Public Sub Dispose() Implements IDisposable.Dispose
         Console.SetOut(objConsole)
     End Sub
+End Class
+
+Public Class BricscadPluginTests
+    Inherits PluginHost
 
     <Fact>
     Public Sub Initialize_SetsRootFromCurFolderOrPluginFolderAndAttachesQuitHandler()

@@ -12,6 +12,7 @@ Public NotInheritable Class FormDriver
     Public ReadOnly Messages As New List(Of String)
     Private ReadOnly objTimer As New Timer With {.Interval = 100}
     Private ReadOnly objHandler As Action(Of Form)
+    Private ReadOnly lstHandled As New HashSet(Of Form)
 
     Public Sub New(Optional ByVal handler As Action(Of Form) = Nothing)
         objHandler = handler
@@ -26,10 +27,20 @@ Public NotInheritable Class FormDriver
             If objText IsNot Nothing Then
                 Messages.Add(CStr(objText.GetValue(objForm)))
                 objForm.Close()
-            ElseIf objHandler IsNot Nothing Then
-                objHandler(objForm)
+            ElseIf objHandler IsNot Nothing AndAlso lstHandled.Add(objForm) Then
+                ' Run outside the tick, so that the dialogs the handler opens are answered too.
+                objForm.BeginInvoke(Sub() objHandler(objForm))
             End If
         Next
+    End Sub
+
+    ''' <summary>The form's control (WithEvents member) of that name.</summary>
+    Public Shared Function Control(Of T)(ByVal objForm As Form, ByVal strName As String) As T
+        Return CType(objForm.GetType().GetProperty(strName, BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(objForm), T)
+    End Function
+
+    Public Shared Sub Click(ByVal objForm As Form, ByVal strName As String)
+        Control(Of Button)(objForm, strName).PerformClick()
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
