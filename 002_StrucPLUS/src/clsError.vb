@@ -8,7 +8,7 @@ Public NotInheritable Class clsError
     ''' </summary>
     Public Shared intDebugPosition As Integer
 
-    Public Shared Sub DrameVioSupport_Exception(ByVal ex As Exception, Optional ByVal strMessage As String = "", Optional ByVal intPosition As Integer = 0)
+    Public Shared Sub DrameVioSupport_Exception(ByVal ex As System.Exception, Optional ByVal strMessage As String = "", Optional ByVal intPosition As Integer = 0)
         Try
             Dim strPrompt As String = "Error: " & ex.Message
             If strMessage <> "" Then

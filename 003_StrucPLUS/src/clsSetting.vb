@@ -4,6 +4,9 @@ Option Compare Text
 ''' calls.
 ''' </summary>
 Public NotInheritable Class clsSetting
+    ' The product and release whose registry settings are read and written here.
+    Private Shared ReadOnly strProduct As String = glProduct.strPublicConstProductName
+    Private Shared ReadOnly strReleaseRevitVersion As String = "2021"
 
     'inifile fuctions
     Private Declare Function GetPrivateProfileString Lib "kernel32" Alias "GetPrivateProfileStringA" (ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpDefault As String, ByVal lpReturnedString As String, ByVal nSize As Int32, ByVal lpFileName As String) As Int32

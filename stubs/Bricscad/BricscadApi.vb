@@ -109,8 +109,11 @@ Partial Friend NotInheritable Class LispHost
         Global.Bricscad.ApplicationServices.Application.Quit()
     End Sub
 
-    ''' <summary>Records this program as an installed BricsCAD V21, as BricsCAD's installer does.</summary>
-    Private Shared Sub Register()
+    ''' <summary>With the argument register: records this program as an installed BricsCAD V21, as BricsCAD's installer does.</summary>
+    Private Shared Function Register(ByVal strArgument As String) As Boolean
+        If Not strArgument.Equals("register", StringComparison.OrdinalIgnoreCase) Then
+            Return False
+        End If
         Dim strFolder As String = AppDomain.CurrentDomain.BaseDirectory
         Using objKey As RegistryKey = Registry.LocalMachine.CreateSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall\{BricsCAD V21 stand-in}")
             objKey.SetValue("Publisher", "Bricsys")
@@ -128,5 +131,6 @@ Partial Friend NotInheritable Class LispHost
             End If
         End Using
         Console.WriteLine("Registered as BricsCAD V21 (x64) in " & strFolder)
-    End Sub
+        Return True
+    End Function
 End Class

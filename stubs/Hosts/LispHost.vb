@@ -109,8 +109,7 @@ Partial Friend NotInheritable Class LispHost
             Console.WriteLine(HostName & " stand-in started.")
             Return 0
         End If
-        If args(0).Equals("register", StringComparison.OrdinalIgnoreCase) Then
-            Register()
+        If Register(args(0)) Then
             Return 0
         End If
         OpenDrawing()
