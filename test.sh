@@ -3,9 +3,10 @@
 # Ends with the line "N passed, N failed"; exits non-zero when a build or a test fails.
 set -u
 cd "$(dirname "$0")"
-projects="stubs/Bricscad/Bricscad.vbproj 001_InstallStrucPLUS/src/InstallStrucPLUS.vbproj 002_StrucPLUS/src/StrucPLUS.vbproj"
+projects="stubs/Bricscad/Bricscad.vbproj 001_InstallStrucPLUS/src/InstallStrucPLUS.vbproj 002_StrucPLUS/src/StrucPLUS.vbproj stubs/AutoCAD/AutoCAD.vbproj 003_StrucPLUS/src/StrucPLUS.vbproj"
 tests="tests/InstallerTests/InstallerTests.vbproj:build/tests/installer/Install/InstallerTests.dll
-tests/BricscadPluginTests/BricscadPluginTests.vbproj:build/tests/bricscad/BricscadPluginTests.dll"
+tests/BricscadPluginTests/BricscadPluginTests.vbproj:build/tests/bricscad/BricscadPluginTests.dll
+tests/AutoCADPluginTests/AutoCADPluginTests.vbproj:build/tests/autocad/AutoCADPluginTests.dll"
 for p in $projects $(for t in $tests; do echo "${t%%:*}"; done); do
   dotnet build "$p" -nologo -v q -clp:ErrorsOnly || { echo "build failed: $p"; echo "0 passed, 1 failed"; exit 1; }
 done
