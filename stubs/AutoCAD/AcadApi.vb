@@ -95,20 +95,6 @@ Namespace EditorInput
     End Class
 End Namespace
 
-Namespace DatabaseServices
-    Public Enum LispDataType
-        None
-        [Double]
-        Int16
-        Int32
-        Text = 5005
-        ObjectId
-        SelectionSet
-        Nil
-        T_atom
-    End Enum
-End Namespace
-
 Partial Friend NotInheritable Class LispHost
     Private Const HostName As String = "AutoCAD"
 

@@ -2,7 +2,6 @@
 ' members the plug-in calls, and the host program (Bricscad.exe, see ../Hosts/LispHost.vb).
 ' "Bricscad.exe register" records it as an installed BricsCAD V21 (uninstall entry and profile keys)
 ' for the installer to find.
-Imports Microsoft.Win32
 
 Namespace Global.Bricscad.ApplicationServices
     Public NotInheritable Class Application
@@ -78,20 +77,6 @@ Namespace Global.BricscadApp
             Console.Write(vbLf & "[command] " & command.TrimEnd(ChrW(13), ChrW(10)))
         End Sub
     End Class
-End Namespace
-
-Namespace DatabaseServices
-    Public Enum LispDataType
-        None
-        [Double]
-        Int16
-        Int32
-        Text = 5005
-        ObjectId
-        SelectionSet
-        Nil
-        T_atom
-    End Enum
 End Namespace
 
 Partial Friend NotInheritable Class LispHost

@@ -1,11 +1,9 @@
 ' Part of the plain stand-ins for the CAD hosts (BricsCAD, AutoCAD): not those programs. This file is
 ' compiled into both stand-ins; each project's root namespace (Teigha, Autodesk.AutoCAD) places its
-' Runtime and DatabaseServices types, and its Import items give the host's ApplicationServices.
+' Runtime and DatabaseServices types.
 ' It does the host's part for the plug-in and no more: opens a drawing, loads the plug-in, calls
 ' Initialize, evaluates LISP inputs such as (DorleRex_dotNet "SPBEAM") by calling the matching
 ' LispFunction, prints the results as LISP would, and at the end raises BeginQuit and calls Terminate.
-Imports System.Globalization
-Imports System.Reflection
 
 Namespace Runtime
     Public Interface IExtensionApplication
@@ -43,6 +41,18 @@ Namespace Runtime
 End Namespace
 
 Namespace DatabaseServices
+    Public Enum LispDataType
+        None
+        [Double]
+        Int16
+        Int32
+        Text = 5005
+        ObjectId
+        SelectionSet
+        Nil
+        T_atom
+    End Enum
+
     Public Structure ObjectId
         Public ReadOnly Property Handle As Long
     End Structure

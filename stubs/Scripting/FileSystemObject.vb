@@ -1,7 +1,6 @@
 ' A small replacement for the COM class "Scripting.FileSystemObject" of Windows, which is not on
 ' this machine: CreateObject finds it by its ProgId. Only GetDrive(...).SerialNumber, which the
 ' licence code reads.
-Imports System.Runtime.InteropServices
 
 <ProgId("Scripting.FileSystemObject")>
 Public Class FileSystemObject

@@ -1,8 +1,3 @@
-Imports System.IO
-Imports System.Windows.Forms
-Imports Autodesk.AutoCAD.ApplicationServices
-Imports Microsoft.Win32
-
 ''' <summary>What the AutoCAD plug-in does beyond the BricsCAD one, as the AutoCAD stand-in runs it.</summary>
 Public Class AutoCADPluginTests
     Implements IDisposable

@@ -1,7 +1,3 @@
-Imports System.IO
-Imports Bricscad.ApplicationServices
-Imports Microsoft.Win32
-
 ''' <summary>The plug-in as the BricsCAD stand-in runs it: one open drawing, the command line captured.</summary>
 Public MustInherit Class PluginHost
     Implements IDisposable
@@ -14,7 +10,7 @@ Public MustInherit Class PluginHost
         Directory.CreateDirectory(strRoot)
         File.WriteAllText(Path.Combine(strRoot, "SP2000.lsp"), "")
         Registry.CurrentUser.CreateSubKey("Software\DorleRex\StrucPLUS").SetValue("CurFolder", strRoot)
-        Application.DocumentManager.MdiActiveDocument = New Document("Drawing1.dwg")
+        Bricscad.ApplicationServices.Application.DocumentManager.MdiActiveDocument = New Document("Drawing1.dwg")
         Console.SetOut(objCommandLine)
     End Sub
 
@@ -44,7 +40,7 @@ Public Class BricscadPluginTests
             Assert.Contains(vbLf & "Loading StrucPLUS, Version=", CommandLine)
             Assert.Equal(strRoot, glCompany.strPublicProduct_folderRoot)
             Assert.Equal(strRoot & "\Add-ons\SPBonus", glProduct.strPublicStrucPLUS_pathAddonSPBonus)
-            Dim objQuit As [Delegate] = CType(GetType(Application).GetField("BeginQuitEvent", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing), [Delegate])
+            Dim objQuit As [Delegate] = CType(GetType(Bricscad.ApplicationServices.Application).GetField("BeginQuitEvent", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing), [Delegate])
             Assert.Contains(objQuit.GetInvocationList(), Function(d) d.Method.Name = "StrucPLUS_app_BeginQuit_dotNetEvent")
 
             ' No CurFolder: the folder of the plug-in holding SP2000.lsp, stored for the next time.

@@ -1,7 +1,3 @@
-Imports System.IO
-Imports System.Windows.Forms
-Imports Microsoft.Win32
-
 ''' <summary>The licence jobs through the plug-in's LISP entry points, each from a new trial state.</summary>
 Public Class LicenceTests
     Inherits PluginHost

@@ -1,6 +1,3 @@
-Imports System.IO
-Imports Microsoft.Win32
-
 Public Class InstallerTests
     Private Const strUninstallKey As String = "SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall\{StrucPLUS installer test}"
     Private Const strProfilesKey As String = "SOFTWARE\Bricsys\BricsCAD\V21x64\en_US\Profiles"

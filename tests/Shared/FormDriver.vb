@@ -1,6 +1,3 @@
-Imports System.Reflection
-Imports System.Windows.Forms
-
 ''' <summary>
 ''' Answers the dialogs that the code under test opens, as a user would: a message box is read and
 ''' closed; another form is handed to the test's own handler. A WinForms timer on the test's thread
@@ -21,7 +18,7 @@ Public NotInheritable Class FormDriver
     End Sub
 
     Private Sub Tick(ByVal sender As Object, ByVal e As EventArgs)
-        For Each objForm As Form In Application.OpenForms.Cast(Of Form)().ToList()
+        For Each objForm As Form In System.Windows.Forms.Application.OpenForms.Cast(Of Form)().ToList()
             If Not objForm.Visible Then Continue For
             Dim objText As FieldInfo = objForm.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
             If objText IsNot Nothing Then
