@@ -12,7 +12,7 @@ for p in $projects $(for t in $tests; do echo "${t%%:*}"; done); do
 done
 runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
 # The tests get a registry (HKCU) of their own.
-export HOME=$(mktemp -d) MONO_IOMAP=all PATH=$PWD/stubs/xdg-open:$PATH
+export HOME=$(mktemp -d) MONO_IOMAP=all PATH=$PWD/stubs/desktop:$PATH
 passed=0; failed=0
 for t in $tests; do
   out=$(xvfb-run -a mono "$runner" "${t#*:}" -noshadow -parallel none 2>&1); echo "$out"

@@ -130,18 +130,24 @@ Public Class LicenceTests
     <Fact>
     Public Sub AccessCode_NetworkFolderMustBeAnExistingUncPath()
         Dim lstStates As New List(Of String)
+        ' MONO_IOMAP maps this UNC form back to the test's root.
+        Dim strUncRoot As String = "\\" & strRoot.TrimStart("/"c).Replace("/", "\")
         Drive(Function() New clsStrucPLUSLicense().AccessCode_dotNet(Args()),
               Sub(f)
                   FormDriver.Control(Of TabControl)(f, "uxLicenseTypeTabControl").SelectedTab = FormDriver.Control(Of TabPage)(f, "uxNetworkTabPage")
                   FormDriver.Control(Of TextBox)(f, "uxNetworkAccessCode").Text = "code"
-                  For Each strFolder As String In {strRoot, "\\server\missing"}
+                  For Each strFolder As String In {strRoot, "\\server\missing", strUncRoot}
                       FormDriver.Control(Of TextBox)(f, "uxNetworkLicenseFolder").Text = strFolder
-                      lstStates.Add(FormDriver.Control(Of Button)(f, "uxNetworkLicenseAuthorise").Enabled & " " & FormDriver.Control(Of Label)(f, "uxErrorLabel").Text)
+                      lstStates.Add(FormDriver.Control(Of Button)(f, "uxNetworkLicenseAuthorise").Enabled & " " & FormDriver.Control(Of Button)(f, "uxNetworkLicenseFolderExplore").Enabled & " " & FormDriver.Control(Of Label)(f, "uxErrorLabel").Text)
                   Next
+                  FormDriver.Click(f, "uxNetworkLicenseFolderExplore")
+                  OpenerLog(1)
                   FormDriver.Click(f, "uxCancelClose")
               End Sub)
-        Assert.StartsWith("False The network license folder is unable to be converted to a fully qualified unc path", lstStates(0))
-        Assert.StartsWith("False The network license folder does not exist.", lstStates(1))
+        Assert.StartsWith("False False The network license folder is unable to be converted to a fully qualified unc path", lstStates(0))
+        Assert.StartsWith("False False The network license folder does not exist.", lstStates(1))
+        Assert.StartsWith("True True ", lstStates(2))
+        Assert.Equal({strUncRoot}, OpenerLog(1))
     End Sub
 
     <Fact>
