@@ -155,7 +155,9 @@ Public NotInheritable Class clsInstallAndPrerequisites
                         End If
 
                     Next
+                    objODBCKey.Close()
                 Next
+                objR.Close()
             End If
 
         Catch ex As Exception

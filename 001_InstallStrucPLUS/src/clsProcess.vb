@@ -129,7 +129,12 @@ Public Class clsProcess
             For Each p As Process In myProcesses
                 If p.ProcessName.ToLower.Contains(strProcessName.ToLower) Then
                     If bolKill = True Then
-                        p.Kill()
+                        ' A process that has exited or may not be killed is passed over, so the
+                        ' other matches are still killed and the scan below still sees it.
+                        Try
+                            p.Kill()
+                        Catch exKill As Exception
+                        End Try
                     End If
                 End If
             Next

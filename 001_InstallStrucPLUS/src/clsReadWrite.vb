@@ -104,7 +104,7 @@ Public NotInheritable Class clsReadWrite
 
             ' FileMode.Create truncates any existing file. Output is always UTF-16 little-endian
             ' with a byte-order mark, whatever encoding the source had.
-            Dim strFileStreamW As StreamWriter = New StreamWriter(New FileStream(strFullFileName, FileMode.Create), System.Text.Encoding.Unicode)
+            Using strFileStreamW As StreamWriter = New StreamWriter(New FileStream(strFullFileName, FileMode.Create), System.Text.Encoding.Unicode)
 
             If strFileStreamW Is Nothing Then
                 clsMessaging.DrameVioSupport_MsgBox("Unable to create file '" & strFullFileName & "' to write...")
@@ -116,6 +116,7 @@ Public NotInheritable Class clsReadWrite
             Next
 
             strFileStreamW.Close()
+            End Using
         Catch exception As Exception
             clsError.DrameVioSupport_Exception(exception)
         End Try
@@ -181,7 +182,6 @@ Public NotInheritable Class clsReadWrite
 
             ' Open file specified by argument
             Dim strFileLine As String
-            strFileLine = strFileStream.ReadLine()
 
             Dim intSelectedLine As Integer = 0
 

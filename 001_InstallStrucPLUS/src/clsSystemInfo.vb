@@ -335,9 +335,9 @@ Public NotInheritable Class clsSystemInfo
     End Function
 
     ''' <summary>
-    ''' Every adapter whose DNSHostname equals the WScript.Network computer name is visited. The
-    ''' last match wins, and a message box is shown for each match. Adapters without a host name
-    ''' never match, and the result stays "" when nothing matches.
+    ''' Every adapter whose DNSHostname, cut to the 15 characters of a NetBIOS name, equals the
+    ''' WScript.Network computer name in any case is visited. The last match wins. Adapters without
+    ''' a host name never match, and the result stays "" when nothing matches.
     ''' </summary>
     Public Shared Function DrameVioSupport_MACAddress() As String
         '-----------------------------------------------------------------
@@ -363,9 +363,8 @@ Public NotInheritable Class clsSystemInfo
         DrameVioSupport_MACAddress = ""
 
         For Each objItem In objItems
-            If objItem.DNSHostname = Net.computerName Then
+            If UCase(Left(objItem.DNSHostname & "", 15)) = UCase(Net.computerName) Then
                 DrameVioSupport_MACAddress = objItem.MacAddress
-                MsgBox("Description: " & objItem.Description & vbCr & "DNS Hostname: " & objItem.DNSHostname & vbCr & "MAC Address: " & objItem.MacAddress)
             End If
         Next
 
@@ -517,11 +516,12 @@ Public NotInheritable Class clsSystemInfo
         End If
 
         ' Entries are not trimmed, so "2003, 2007" compares " 2007" with its leading space and
-        ' never matches "2007".
+        ' never matches "2007". Every installed version counts, not only the newest.
         arrVersions = Split(vers_find, ",")
+        Dim arrInstalled() As String = DrameVioSupport_get_MicrosoftOfficeVersion().Split({","c}, StringSplitOptions.RemoveEmptyEntries)
         DrameVioSupport_Office_vers = False
         For intX = 0 To UBound(arrVersions)
-            If arrVersions(intX) = strAllInstallVersions Then DrameVioSupport_Office_vers = True
+            If arrVersions(intX) = strAllInstallVersions OrElse Array.IndexOf(arrInstalled, arrVersions(intX)) >= 0 Then DrameVioSupport_Office_vers = True
         Next intX
 
     End Function
@@ -546,9 +546,9 @@ Public NotInheritable Class clsSystemInfo
             Try
 
                 'file will be locked while being used (open or modifited) until finished, so try to
-                ' open it for exclusive use.  If this fails (throws an exception) then the
+                ' open it for exclusive reading.  If this fails (throws an exception) then the
                 ' file is not ready to read.
-                Using fileStream As New System.IO.FileStream(strFullFilename, System.IO.FileMode.Open, System.IO.FileAccess.ReadWrite, System.IO.FileShare.None, 100)
+                Using fileStream As New System.IO.FileStream(strFullFilename, System.IO.FileMode.Open, System.IO.FileAccess.Read, System.IO.FileShare.None, 100)
 
                     fileStream.ReadByte()
 
