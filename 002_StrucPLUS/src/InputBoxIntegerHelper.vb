@@ -1,6 +1,7 @@
 Public Class InputBoxInteger
     ''' <summary>
-    ''' When True, the OK button and warning are never touched, so no positivity check runs.
+    ''' When True, the OK button is never touched and the warning is cleared, so no positivity
+    ''' check runs.
     ''' </summary>
     Public bolPublicAllowZero As Boolean
     Private Sub uxOK_Click(sender As Object, e As EventArgs) Handles uxOK.Click
@@ -11,8 +12,7 @@ Public Class InputBoxInteger
     End Sub
 
     ''' <summary>
-    ''' Rechecked only on key release; the designer minimum of 1 already stops arrow clicks going
-    ''' lower.
+    ''' Rechecked only on key release; the designer minimum of 0 stops arrow clicks going lower.
     ''' </summary>
     Private Sub uxInteger_KeyUp(sender As Object, e As KeyEventArgs) Handles uxInteger.KeyUp
         InputBoxInteger_mode()
@@ -26,6 +26,8 @@ Public Class InputBoxInteger
                 uxOK.Enabled = True
                 uxWarning.Text = ""
             End If
+        Else
+            uxWarning.Text = ""
         End If
     End Sub
     ''' <summary>
@@ -48,8 +50,8 @@ End Class
 Public NotInheritable Class InputBoxIntegerHelper
     Public Shared Function DrameVioSupport_InputBoxWithCancelInteger(objView As System.Windows.Forms.IWin32Window, strTitle As String, strText As String, Optional intDefault As Integer = 1, Optional bolAllowZero As Boolean = False) As Integer
         Try
-            Dim inputbox As New InputBoxInteger With {.bolPublicAllowZero = bolAllowZero, .Text = "StrucPLUS(tm) 21.1.0 " & strTitle}
-            ' The control takes 1 to 10000; a default outside that throws, ends in the catch and
+            Using inputbox As New InputBoxInteger With {.bolPublicAllowZero = bolAllowZero, .Text = "StrucPLUS(tm) 21.1.0 " & strTitle}
+            ' The control takes 0 to 10000; a default outside that throws, ends in the catch and
             ' returns 0.
             inputbox.uxInteger.Value = intDefault
             inputbox.uxLabel.Text = strText
@@ -75,6 +77,7 @@ Public NotInheritable Class InputBoxIntegerHelper
             Else
                 Return 0
             End If
+            End Using
         Catch ex As System.Exception
             clsError.DrameVioSupport_Exception(ex, "", 0)
         End Try

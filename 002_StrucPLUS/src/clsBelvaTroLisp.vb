@@ -17,7 +17,7 @@ Public NotInheritable Class clsBelvaTroLisp
 
     ''' <summary>
     ''' Writes one scalar symbol at once. Only the exact types String, Int32, Double and Boolean are
-    ''' recognised; Int16, Single, Long and similar types fall to the Else branch.
+    ''' recognised; Int16, Single, Long and similar types are reported and leave the symbol as it is.
     ''' </summary>
     Public Shared Sub BelvaTro_SetLispSymbol(ByVal acDoc As Document, ByVal strSymbolName As String, ByVal objValue As Object)
 
@@ -35,7 +35,7 @@ Public NotInheritable Class clsBelvaTroLisp
                 'UPGRADE: TFS41293 " Add extra information (parameters)
                 clsError.intDebugPosition = 2
 
-                Dim rblAutoCAD As New ResultBuffer()
+                Using rblAutoCAD As New ResultBuffer()
 
 
                 If objValue.GetType().Equals(GetType(System.String)) = True Then
@@ -45,9 +45,10 @@ Public NotInheritable Class clsBelvaTroLisp
                 ElseIf objValue.GetType().Equals(GetType(System.Double)) = True Then
                     rblAutoCAD.Add(New TypedValue(CInt(LispDataType.Double), objValue))
                 ElseIf objValue.GetType().Equals(GetType(System.Boolean)) = True Then
-                    rblAutoCAD.Add(New TypedValue(CInt(LispDataType.T_atom), objValue))
+                    rblAutoCAD.Add(New TypedValue(CInt(If(CBool(objValue), LispDataType.T_atom, LispDataType.Nil)), objValue))
                 Else
                     clsBelvaTroMessaging.BelvaTro_MsgBox_Prompt("Unable to set lisp value '" & strSymbolName & "' '" & objValue.GetType().ToString() & "'...")
+                    boolCreateSymbol = False
                     rblAutoCAD.Add(New TypedValue(CInt(LispDataType.None), objValue))
                 End If
 
@@ -56,8 +57,8 @@ Public NotInheritable Class clsBelvaTroLisp
                 'were updated to remove the *VER* but the file that was being accessed 
                 'was not."
 
-                Bricscad.[Global].Editor.SetLispSymbol(strSymbolName, rblAutoCAD)
-
+                If boolCreateSymbol Then Bricscad.[Global].Editor.SetLispSymbol(strSymbolName, rblAutoCAD)
+                End Using
 
             End If
 
@@ -186,7 +187,7 @@ Public NotInheritable Class clsBelvaTroLisp
             'UPGRADE: TFS41293
             clsError.intDebugPosition = 1
 
-            Dim rbAC As ResultBuffer = Bricscad.[Global].Editor.GetLispSymbol(strSymbolName)
+            Using rbAC As ResultBuffer = Bricscad.[Global].Editor.GetLispSymbol(strSymbolName)
 
             'UPGRADE: TFS41293
             clsError.intDebugPosition = 2
@@ -247,6 +248,7 @@ Public NotInheritable Class clsBelvaTroLisp
                 clsBelvaTroMessaging.BelvaTro_Prompt("Unable to get lisp value '" & strSymbolName & "'...")
                 BelvaTro_GetLispSymbol = Nothing
             End If
+            End Using
 
         Catch exceptionWhichIsUnsure As System.Exception
 
@@ -259,9 +261,8 @@ Public NotInheritable Class clsBelvaTroLisp
     End Function
 
     ''' <summary>
-    ''' Every item's Value is converted to String, so numbers come back as text. Only
-    ''' Teigha.Runtime.Exception is caught. If GetLispSymbol gives Nothing, GetEnumerator raises
-    ''' NullReferenceException, which reaches the caller.
+    ''' Every item's Value is converted to String, so numbers come back as text. An undefined
+    ''' symbol, or any exception, is reported and gives Nothing.
     ''' </summary>
     Public Shared Function BelvaTro_GetLispSymbolAsListOfString(ByVal acDoc As Document, ByVal strSymbolName As String) As List(Of String)
 
@@ -286,7 +287,7 @@ Public NotInheritable Class clsBelvaTroLisp
 
             BelvaTro_GetLispSymbolAsListOfString = Answer
 
-        Catch exceptionWhichIsUnsure As Teigha.Runtime.Exception
+        Catch exceptionWhichIsUnsure As System.Exception
             clsBelvaTroMessaging.BelvaTro_Prompt(exceptionWhichIsUnsure.Message & vbCr & strSymbolName)
 
             BelvaTro_GetLispSymbolAsListOfString = Nothing

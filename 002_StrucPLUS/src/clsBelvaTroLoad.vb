@@ -38,7 +38,6 @@ Public NotInheritable Class clsBelvaTroLoad
     End Sub
     Public Shared Sub BelvaTroLoadArx(acDoc As Bricscad.ApplicationServices.Document, strArxFullFileName As String)
         Try
-            strArxFullFileName = Replace(strArxFullFileName, "\", "\\")
             clsBelvaTroMessaging.BelvaTro_Prompt("Loading " & strArxFullFileName)
             Teigha.Runtime.SystemObjects.DynamicLinker.LoadModule(strArxFullFileName, False, False)
             Exit Sub

@@ -62,7 +62,7 @@ Public NotInheritable Class clsFileAndFolder
             If File.Exists(strFullFilename) = True Then Return 8
             ' The filter is the bare file name, so only that name in strFoldername is watched, not
             ' subfolders.
-            Dim Watcher As New FileSystemWatcher(strFoldername, Path.GetFileName(strFullFilename))
+            Using Watcher As New FileSystemWatcher(strFoldername, Path.GetFileName(strFullFilename))
             Watcher.EnableRaisingEvents = True
             ' Blocks the calling thread for up to intWaitTimeMilliseconds, and -1 waits without
             ' limit. Any change to that name, including a delete or rename, ends the wait with 8.
@@ -73,6 +73,7 @@ Public NotInheritable Class clsFileAndFolder
             Else
                 Return 8
             End If
+            End Using
 
         Catch ex As System.Exception
             clsError.DrameVioSupport_Exception(ex, "", 0)
@@ -612,8 +613,8 @@ endTryAgain:
 #End Region
 
 #Region "Compact path"
-    Private Declare Function PathCompactPathEx Lib "shlwapi.dll" Alias "PathCompactPathExA" (ByVal pszOut As String, ByVal pszSrc As String, ByVal cchMax As Long, ByVal dwFlags As Long) As Long
-    Private Declare Function PathCompactPath Lib "shlwapi.dll" Alias "PathCompactPathA" (ByVal hDC As Long, ByVal pszPath As String, ByVal dx As Long) As Long
+    Private Declare Function PathCompactPathEx Lib "shlwapi.dll" Alias "PathCompactPathExA" (ByVal pszOut As String, ByVal pszSrc As String, ByVal cchMax As Integer, ByVal dwFlags As Integer) As Integer
+    Private Declare Function PathCompactPath Lib "shlwapi.dll" Alias "PathCompactPathA" (ByVal hDC As IntPtr, ByVal pszPath As String, ByVal dx As Integer) As Integer
     ''' <summary>
     ''' Comapct path
     ''' </summary>

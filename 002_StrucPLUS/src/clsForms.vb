@@ -100,8 +100,8 @@ Public NotInheritable Class clsForms
                                                                                     strRegLocation, strControlName)
                 End If
                 clsError.intDebugPosition = 11
-                ' When objList is Nothing, the existing items stay, but the text is still set to
-                ' an empty string. strSelectedItem is only filled inside the loop.
+                ' When objList is Nothing, the existing items stay and the text is set to the
+                ' stored value.
                 If Not objList Is Nothing Then
                     objComboBox.Items.Clear()
 
@@ -129,6 +129,8 @@ Public NotInheritable Class clsForms
                         objComboBox.Items.Add(objItem)
 
                     Next
+                Else
+                    strSelectedItem = strSignal
                 End If
                 clsError.intDebugPosition = 17
                 objComboBox.Text = strSelectedItem
@@ -1079,6 +1081,8 @@ Public NotInheritable Class clsForms
             End If
             '----------------------------------------------------------------------------------
         Catch ex As Exception
+            ' Stop FindSpellCheck thread
+            keepCheckerAlive = False
             clsError.DrameVioSupport_Exception(ex, "", clsError.intDebugPosition)
         End Try
     End Sub

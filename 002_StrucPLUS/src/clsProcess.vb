@@ -103,9 +103,14 @@ Public Class clsProcess
             '### kill processes first...
             For Each p As Process In procs
                 If p.ProcessName.ToLower.Contains(strProcessName.ToLower) Then
-                    ' An exception from Kill ends the method with False, and the remaining matches
-                    ' are not killed.
-                    If bolKill Then p.Kill()
+                    ' A process that has exited or may not be killed is passed over, so the other
+                    ' matches are still killed and the scan below still sees it.
+                    If bolKill Then
+                        Try
+                            p.Kill()
+                        Catch exKill As Exception
+                        End Try
+                    End If
                 End If
             Next p
             If bolShowMessage Then

@@ -103,7 +103,7 @@ Public NotInheritable Class clsReadWrite
         Try 'Open a file handle in create mode.
             ' FileMode.Create truncates an existing file. Encoding.Unicode writes UTF-16
             ' little-endian with a byte-order mark.
-            Dim fileWriter As StreamWriter = New StreamWriter(New FileStream(strFullFileName, FileMode.Create), Encoding.Unicode)
+            Using fileWriter As StreamWriter = New StreamWriter(New FileStream(strFullFileName, FileMode.Create), Encoding.Unicode)
             If fileWriter Is Nothing Then
                 clsMessaging.DrameVioSupport_MsgBox("Unable to create file '" & strFullFileName & "' to write...")
             Else
@@ -111,6 +111,7 @@ Public NotInheritable Class clsReadWrite
                     fileWriter.WriteLine(strWriteLine) 'Write the line into the file.
                 Next strWriteLine : fileWriter.Close()
             End If
+            End Using
         Catch ex As Exception : clsError.DrameVioSupport_Exception(ex, "", 0) : End Try : End Sub
     ''' <summary>
     ''' Returns False if the file is missing or an exception is handled.
@@ -150,7 +151,7 @@ Public NotInheritable Class clsReadWrite
     Public Shared Function DrameVioSupport_SearchFileForString(ByVal strFullFileName As String, ByVal strSerachString As String, _
                                                               Optional ByVal intNumberOfFollowingLinesToCombine As Integer = 0) As String
         Try : Dim srReader As System.IO.StreamReader = System.IO.File.OpenText(strFullFileName)
-            Dim input As String = srReader.ReadLine
+            Dim input As String
             Dim intLineCount As Integer = 0
             clsBelvaTroMessaging.BelvaTro_Prompt("Searching for '" & strSerachString & "' line number ")
             input = ""

@@ -13,6 +13,7 @@ Public NotInheritable Class clsRegistry
             If regKeyTest Is Nothing Then
                 Return False
             Else
+                regKeyTest.Close()
                 Return True
             End If
         Catch ex As Exception
@@ -32,7 +33,6 @@ Public NotInheritable Class clsRegistry
             Dim intID As Integer = 0
             Dim intMAX As Integer = regKey.SubKeyCount
             Do Until bolKeyExist Or intID = intMAX
-                MsgBox(regKey.GetSubKeyNames()(intID).ToLower())
                 If regKey.GetSubKeyNames()(intID).ToLower() = strSubKey.ToLower() Then
                     bolKeyExist = True
                 End If
@@ -79,8 +79,9 @@ Public NotInheritable Class clsRegistry
         Try
             Dim regSubKey As RegistryKey = Nothing
             If InStr(strSubKey, "\") > 0 Then
-                regSubKey = regKey.OpenSubKey(Left(strSubKey, InStr(strSubKey, "\") - 1))
-                regSubKey = DrameVioSupport_regGet_SubKey(regSubKey, Mid(strSubKey, InStr(strSubKey, "\") + 1))
+                Using regParentKey As RegistryKey = regKey.OpenSubKey(Left(strSubKey, InStr(strSubKey, "\") - 1))
+                    regSubKey = DrameVioSupport_regGet_SubKey(regParentKey, Mid(strSubKey, InStr(strSubKey, "\") + 1))
+                End Using
             Else
                 regSubKey = regKey.OpenSubKey(strSubKey)
             End If
@@ -100,20 +101,21 @@ Public NotInheritable Class clsRegistry
 
         Try
 
-            Dim regsubKey As RegistryKey = regRoot.OpenSubKey(strKey, False)
-            If regsubKey Is Nothing = False Then
-                Return regsubKey.GetValue(strRegistryName, objDefault)
-            Else
-                If objDefault Is Nothing = False Then
+            Using regsubKey As RegistryKey = regRoot.OpenSubKey(strKey, False)
+                If regsubKey Is Nothing = False Then
+                    Return regsubKey.GetValue(strRegistryName, objDefault)
+                Else
+                    If objDefault Is Nothing = False Then
 
-                    If TypeOf objDefault Is Boolean Then
-                        DrameVioSupport_RegistrySetDWORDvalue(regRoot, strKey, strRegistryName, objDefault)
-                    ElseIf TypeOf objDefault Is String Then
-                        DrameVioSupport_RegistrySetStringValue(regRoot, strKey, strRegistryName, objDefault)
+                        If TypeOf objDefault Is Boolean Then
+                            DrameVioSupport_RegistrySetDWORDvalue(regRoot, strKey, strRegistryName, objDefault)
+                        ElseIf TypeOf objDefault Is String Then
+                            DrameVioSupport_RegistrySetStringValue(regRoot, strKey, strRegistryName, objDefault)
+                        End If
                     End If
+                    Return objDefault
                 End If
-                Return objDefault
-            End If
+            End Using
 
         Catch ex As Exception
             clsError.DrameVioSupport_Exception(ex, "", 0)
@@ -138,6 +140,7 @@ Public NotInheritable Class clsRegistry
                     objRegistryKey = objParentKey.CreateSubKey(strSubKeyName)
                 End If
                 objRegistryKey.SetValue(strValueName, objValue)
+                objRegistryKey.Close()
             Catch ex As Exception
                 clsMessaging.DrameVioSupport_MsgBox("DrameVioSupport_RegistrySetStringValue: Unable to set key '" & objParentKey.Name & "\" & strSubKeyName & "\" & strValueName & "'" & objValue.ToString & "'..." & ex.Message)
             End Try
@@ -310,10 +313,11 @@ Public NotInheritable Class clsRegistry
                     clsError.intDebugPosition = 4
                     ' An exe is guessed only when bolMustHaveExe is set and InstallLocation is
                     ' present. The name tests run in order and the first match wins, so a name
-                    ' containing both "AutoCAD" and "Revit" gets Acad.exe. The exe name is
-                    ' appended with no separator, so InstallLocation must end in a backslash:
-                    ' "C:\Apps\BricsCAD\" gives "C:\Apps\BricsCAD\Bricscad.exe".
+                    ' containing both "AutoCAD" and "Revit" gets Acad.exe. A backslash is added
+                    ' to an InstallLocation without one: "C:\Apps\BricsCAD" gives
+                    ' "C:\Apps\BricsCAD\Bricscad.exe".
                     If bolMustHaveExe = True And clsOperators.DrameVioSupport_NotNothingNotEmpty(displayInstallLocation) Then
+                        If Not displayInstallLocation.EndsWith("\") Then displayInstallLocation &= "\"
                         If InStr(displayName.ToUpper, "AUTOCAD".ToUpper) > 0 Then
                             strexeFile = displayInstallLocation & "Acad.exe"
                         ElseIf InStr(displayName.ToUpper, "BRICSCAD".ToUpper) > 0 Then

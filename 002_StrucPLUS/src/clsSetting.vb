@@ -169,7 +169,8 @@ Public NotInheritable Class clsSetting
             Dim lngLength As Integer = WritePrivateProfileString(strSection, strKey, strValue, strTXTFile)
             Dim bolReplyTXT As Boolean = False
 
-            If lngLength = 0 Then
+            ' The API returns zero when the write fails.
+            If lngLength <> 0 Then
                 bolReplyTXT = True
             End If
             If lngLength = 1 Then

@@ -101,9 +101,8 @@ Public NotInheritable Class clsString
                     'Finally "find" the number you have been searching for.
 
                     clsError.intDebugPosition = 2
-                    ' Only the first run of digits counts, but the Replace below swaps every
-                    ' copy of that same digit text in the tail. With length 1, "1-1" becomes
-                    ' "2-2".
+                    ' Only the first run of digits counts, and the Replace below swaps only that
+                    ' first copy of the digit text. With length 1, "1-1" becomes "2-1".
                     Dim strFoundNumber = System.Text.RegularExpressions.Regex.Match(strValueToCheck, "\d+").Value
                     If Not clsOperators.DrameVioSupport_NotNothingNotEmpty(strFoundNumber) Then Return strString
 
@@ -132,7 +131,7 @@ Public NotInheritable Class clsString
                         End If
 
                         clsError.intDebugPosition = 7
-                        strValueToCheck = Replace(strValueToCheck, strFoundNumber, strIncrementedStringNumber)
+                        strValueToCheck = Replace(strValueToCheck, strFoundNumber, strIncrementedStringNumber, 1, 1)
                         Return strRemainder & strValueToCheck
                     End If
                 End If
@@ -403,7 +402,8 @@ Public NotInheritable Class clsString
 
 #Region "Methods - Clean String"
     ''' <summary>
-    ''' Pads with leading zeros, so (3, 7) gives "007".
+    ''' Pads with leading zeros, so (3, 7) gives "007"; a longer number keeps its last digits, so
+    ''' (3, 12345) gives "345".
     ''' </summary>
     Public Shared Function DrameVioSupport_number_length(ByVal length_leng As Integer, ByVal length_num1 As Long) As String
 
@@ -423,7 +423,7 @@ Public NotInheritable Class clsString
             Loop
         End If
         If length_length1 > length_leng Then
-            length_num2 = Left(length_num2, length_length1 - length_leng - 1)
+            length_num2 = Right(length_num2, length_leng)
         End If
 
         DrameVioSupport_number_length = length_num2
@@ -675,10 +675,10 @@ Public NotInheritable Class clsString
                 Return "Specialist Lighting"
             ElseIf mlStrSheetRefs.Contains("LIGHTING") Then
                 Return "Lighting"
-            ElseIf mlStrSheetRefs.Contains("MECH") Then
-                Return "Mechanical"
             ElseIf mlStrSheetRefs.Contains("MECH-ELEC") Then
                 Return "Mechanical & Electrical"
+            ElseIf mlStrSheetRefs.Contains("MECH") Then
+                Return "Mechanical"
             ElseIf mlStrSheetRefs.Contains("NBN") Then
                 Return "National Broadband Network"
             ElseIf mlStrSheetRefs.Contains("ELEC") Then

@@ -25,16 +25,16 @@ Public Class clsStrucPLUSmassProp
 
             ' ExpData Area
             strPublicMPRFileSingleString = ReadMassProp_ExtractSingle(strPublicMPRFile, "Area:")
-            ' Nothing means the file or the label was not found, and the symbol is then not set by
-            ' this call.
-            If strPublicMPRFileSingleString Is Nothing = False Then
+            ' Nothing or "" means the file, the label or its number was not found, and the symbol is
+            ' then not set by this call.
+            If String.IsNullOrEmpty(strPublicMPRFileSingleString) = False Then
                 Call clsBelvaTroMessaging.BelvaTro_Prompt("Area: " + strPublicMPRFileSingleString)
                 Call clsBelvaTroLisp.BelvaTro_SetLispSymbol(acDoc, "dblMPRArea", CDbl(strPublicMPRFileSingleString))
             End If
 
             ' ExpData Perimeter:
             strPublicMPRFileSingleString = ReadMassProp_ExtractSingle(strPublicMPRFile, "Perimeter:")
-            If strPublicMPRFileSingleString Is Nothing = False Then
+            If String.IsNullOrEmpty(strPublicMPRFileSingleString) = False Then
                 Call clsBelvaTroMessaging.BelvaTro_Prompt("Perimeter: " + strPublicMPRFileSingleString)
                 Call clsBelvaTroLisp.BelvaTro_SetLispSymbol(acDoc, "dblMPRPerimeter", CDbl(strPublicMPRFileSingleString))
             End If
@@ -45,11 +45,11 @@ Public Class clsStrucPLUSmassProp
             Dim strMPRBoundingBoxUpperX As String = ""
             Dim strMPRBoundingBoxUpperY As String = ""
             Call ReadMassProp_ExtractDouble(strPublicMPRFile, "Bounding box:", "X:", "Y:", strMPRBoundingBoxLowerX, strMPRBoundingBoxLowerY)
-            If strMPRBoundingBoxLowerX Is Nothing = False Then
+            If String.IsNullOrEmpty(strMPRBoundingBoxLowerX) = False Then
                 Call clsBelvaTroMessaging.BelvaTro_Prompt("BoundingBoxX: " + strMPRBoundingBoxLowerX)
                 Call clsBelvaTroLisp.BelvaTro_SetLispSymbol(acDoc, "dblMPRBoundingBoxX", CDbl(strMPRBoundingBoxLowerX))
             End If
-            If strMPRBoundingBoxLowerY Is Nothing = False Then
+            If String.IsNullOrEmpty(strMPRBoundingBoxLowerY) = False Then
                 Call clsBelvaTroMessaging.BelvaTro_Prompt("BoundingBoxY: " + strMPRBoundingBoxLowerY)
                 Call clsBelvaTroLisp.BelvaTro_SetLispSymbol(acDoc, "dblMPRBoundingBoxY", CDbl(strMPRBoundingBoxLowerY))
             End If
@@ -65,7 +65,7 @@ Public Class clsStrucPLUSmassProp
 
     ''' <summary>
     ''' Returns Nothing when the file is missing, the label is absent or a Teigha exception occurs;
-    ''' otherwise it returns the leading run of digits, which may be empty.
+    ''' otherwise it returns the leading number (sign, digits and decimal point), which may be empty.
     ''' </summary>
     Function ReadMassProp_ExtractSingle(ByVal strMPRfile As String, ByVal strSerachString As String) As String
 
@@ -79,10 +79,10 @@ Public Class clsStrucPLUSmassProp
                     ' Spaces are removed before the digit scan, so "1 250" is read as "1250".
                     strResult = Replace(strResult, " ", "")
                     Dim strNewResult = ""
-                    ' Digits are kept up to the first other character, so "1250.75" gives "1250",
-                    ' and a leading sign or letter gives an empty string.
+                    ' Digits and the decimal point are kept up to the first other character, so
+                    ' "1250.75" gives "1250.75" and "-2.5" gives "-2.5"; a letter gives an empty string.
                     For Each NextChar As Char In strResult
-                        If Char.IsNumber(NextChar.ToString, 0) = True Then
+                        If Char.IsNumber(NextChar.ToString, 0) = True OrElse NextChar = "."c OrElse (NextChar = "-"c AndAlso strNewResult = "") Then
                             strNewResult = strNewResult & NextChar.ToString
                         Else
                             Return strNewResult
@@ -117,13 +117,13 @@ Public Class clsStrucPLUSmassProp
                     strResult = Replace(strResult, " ", "")
                     Call clsBelvaTroMessaging.BelvaTro_Prompt("Line:" + strResult)
                     ' X is the number after strSerachString1 and Y the number after strSerachString2,
-                    ' each read as its leading digits; a missing label leaves its output as it is.
+                    ' each read as its leading number; a missing label leaves its output as it is.
                     For Each strLabel As String In {strSerachString1, strSerachString2}
                         Dim strAfterLabel As String = clsString.DrameVioSupport_FilterText(strResult, strLabel, Nothing)
                         If strAfterLabel Is Nothing Then Continue For
                         Dim strNewResult = ""
                         For Each NextChar As Char In strAfterLabel
-                            If Char.IsNumber(NextChar.ToString, 0) = False Then Exit For
+                            If Char.IsNumber(NextChar.ToString, 0) = False AndAlso NextChar <> "."c AndAlso Not (NextChar = "-"c AndAlso strNewResult = "") Then Exit For
                             strNewResult = strNewResult & NextChar.ToString
                         Next
                         If strLabel Is strSerachString1 Then strMPRBoundingBoxLowerX = strNewResult Else strMPRBoundingBoxLowerY = strNewResult

@@ -283,17 +283,13 @@ Public NotInheritable Class clsSystemInfo
         Dim objItem
         Dim objNet = CreateObject("WScript.Network")
         DrameVioSupport_MACAddress = ""
-        ' The loop does not stop at a match, so the last adapter whose DNS host name equals the
-        ' computer name wins. A message box appears for every match. If none match, the result
-        ' stays "".
+        ' The loop does not stop at a match, so the last adapter whose DNS host name, cut to the
+        ' 15 characters of a NetBIOS name, equals the computer name in any case wins. An adapter
+        ' without a host name never matches. If none match, the result stays "".
         For Each objItem In colItems '' <<== Loop
-            If objItem.DNSHostname = objNet.computerName Then
+            If UCase(Left(objItem.DNSHostname & "", 15)) = UCase(objNet.computerName) Then
                 '' << Main Portion of Getting the MAC Address >>
                 DrameVioSupport_MACAddress = objItem.MacAddress
-
-                MsgBox("Description: " & objItem.Description & vbCr & _
-                    "DNS Hostname: " & objItem.DNSHostname & vbCr & _
-                    "MAC Address: " & objItem.MacAddress)
             End If
         Next
     End Function
@@ -388,8 +384,8 @@ Public NotInheritable Class clsSystemInfo
     End Function
 
     ''' <summary>
-    ''' Unlike DrameVioSupport_get_MicrosoftOfficeVersion, this compares only the newest installed
-    ''' version. vers_find is a comma list such as "2003,2007", and entries must match exactly, so
+    ''' Every installed version from DrameVioSupport_get_MicrosoftOfficeVersion is compared.
+    ''' vers_find is a comma list such as "2003,2007", and entries must match exactly, so
     ''' "2003, 2007" never matches 2007 because of the space. The answer is the text "True" or
     ''' "False".
     ''' </summary>
@@ -429,13 +425,14 @@ Public NotInheritable Class clsSystemInfo
         End If
 
         ' An empty vers_find splits into one empty entry, which never equals a version, giving
-        ' "False".
+        ' "False". Every installed version counts, not only the newest.
         strArray = Split(vers_find, ",")
+        Dim strInstalled() As String = DrameVioSupport_get_MicrosoftOfficeVersion().Split({","c}, StringSplitOptions.RemoveEmptyEntries)
 
         strReturn = False
         'loop through the array to see if user has any of the checked versions
         For intCounter = 0 To UBound(strArray)
-            If strArray(intCounter) = strCurrentVersion Then
+            If strArray(intCounter) = strCurrentVersion OrElse Array.IndexOf(strInstalled, strArray(intCounter)) >= 0 Then
                 strReturn = True
             End If
         Next
@@ -460,9 +457,9 @@ Public NotInheritable Class clsSystemInfo
         ' straight to the prompt.
         While intCounter < intWaitTimeMilliseconds
             Try
-                ' ReadWrite with FileShare.None succeeds only when no other handle is open on the
-                ' file. It also needs write access, so a read-only file always ends at the prompt.
-                Using stream As New System.IO.FileStream(strFullFilename, System.IO.FileMode.Open, System.IO.FileAccess.ReadWrite, System.IO.FileShare.None, 100)
+                ' Read with FileShare.None succeeds only when no other handle is open on the
+                ' file. Only read access is asked for, so a read-only file can be ready too.
+                Using stream As New System.IO.FileStream(strFullFilename, System.IO.FileMode.Open, System.IO.FileAccess.Read, System.IO.FileShare.None, 100)
                     stream.ReadByte()
                     Exit Sub
                 End Using

@@ -67,7 +67,7 @@ Namespace DatabaseServices
     End Structure
 
     Public Class ResultBuffer
-        Implements IEnumerable
+        Implements IEnumerable, IDisposable
         Private ReadOnly lstValues As New List(Of TypedValue)
         Public Sub Add(ByVal value As TypedValue)
             lstValues.Add(value)
@@ -81,6 +81,9 @@ Namespace DatabaseServices
         Private Function GetEnumeratorUntyped() As IEnumerator Implements IEnumerable.GetEnumerator
             Return GetEnumerator()
         End Function
+        ''' <summary>The stand-in's values are managed: nothing to free.</summary>
+        Public Sub Dispose() Implements IDisposable.Dispose
+        End Sub
     End Class
 
     Public Class ResultBufferEnumerator

@@ -81,12 +81,12 @@ Public Class BricscadPluginTests
     <Fact>
     Public Sub ReadMassProp_SetsAreaPerimeterAndBoundingBox()
         Using New FormDriver()
-            ReadMassProp("MASSPROP" & vbCrLf & "Area: 1250.7500" & vbCrLf & "Perimeter: 150.0000" & vbCrLf & "Bounding box: X: 10.0000 -- 60.0000" & vbCrLf & "              Y: 20.0000 -- 45.0000" & vbCrLf)
+            ReadMassProp("Area: 1250.7500" & vbCrLf & "Perimeter: 150.0000" & vbCrLf & "Bounding box: X: -10.5000 -- 60.0000" & vbCrLf & "              Y: 20.2500 -- 45.0000" & vbCrLf)
         End Using
-        Assert.Equal(1250.0, LispSymbol("dblMPRArea"))
+        Assert.Equal(1250.75, LispSymbol("dblMPRArea"))
         Assert.Equal(150.0, LispSymbol("dblMPRPerimeter"))
-        Assert.Equal(10.0, LispSymbol("dblMPRBoundingBoxX"))
-        Assert.Equal(20.0, LispSymbol("dblMPRBoundingBoxY"))
+        Assert.Equal(-10.5, LispSymbol("dblMPRBoundingBoxX"))
+        Assert.Equal(20.25, LispSymbol("dblMPRBoundingBoxY"))
     End Sub
 
     <Fact>
@@ -97,8 +97,9 @@ Public Class BricscadPluginTests
             Assert.Null(LispSymbol("dblMPRArea"))
             Assert.Null(LispSymbol("dblMPRBoundingBoxX"))
 
-            ReadMassProp("MASSPROP" & vbCrLf & "Area: 7.5" & vbCrLf & "Bounding box: X: 3.0000 -- 6.0000" & vbCrLf)
-            Assert.Equal(7.0, LispSymbol("dblMPRArea"))
+            ' A label without a number sets nothing either.
+            ReadMassProp("MASSPROP" & vbCrLf & "Area: 7.5" & vbCrLf & "Perimeter: none" & vbCrLf & "Bounding box: X: 3.0000 -- 6.0000" & vbCrLf)
+            Assert.Equal(7.5, LispSymbol("dblMPRArea"))
             Assert.Null(LispSymbol("dblMPRPerimeter"))
             Assert.Equal(3.0, LispSymbol("dblMPRBoundingBoxX"))
             Assert.Null(LispSymbol("dblMPRBoundingBoxY"))
