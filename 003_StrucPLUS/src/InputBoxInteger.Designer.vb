@@ -37,7 +37,7 @@ Partial Class InputBoxInteger
         Me.uxInteger.Dock = System.Windows.Forms.DockStyle.Fill
         Me.uxInteger.Location = New System.Drawing.Point(3, 51)
         Me.uxInteger.Maximum = New Decimal(New Integer() {10000, 0, 0, 0})
-        Me.uxInteger.Minimum = New Decimal(New Integer() {1, 0, 0, 0})
+        Me.uxInteger.Minimum = New Decimal(New Integer() {0, 0, 0, 0})
         Me.uxInteger.Name = "uxInteger"
         Me.uxInteger.Size = New System.Drawing.Size(85, 22)
         Me.uxInteger.TabIndex = 0

@@ -6,7 +6,7 @@ Imports Autodesk.AutoCAD.Geometry
 
 Public Class InputBoxInteger
     ''' <summary>
-    ''' Set before showing; when False, values below 1 disable OK.
+    ''' Set before showing; when False, values below 1 disable OK; when True, the warning is cleared.
     ''' </summary>
     Public bolPublicAllowZero As Boolean
 #Region " Buttons "
@@ -31,6 +31,7 @@ Public Class InputBoxInteger
             Else : uxOK.Enabled = True
                 uxWarning.Text = ""
             End If
+        Else : uxWarning.Text = ""
         End If
     End Sub
 #End Region

@@ -10,9 +10,9 @@ Public NotInheritable Class InputBoxIntegerHelper
         ' Returns the value on OK, and 0 on cancel or error, so 0 also means cancelled unless zero
         ' is allowed.
         Try
-            Dim objInputBox As New InputBoxInteger With {.bolPublicAllowZero = bolAllowZero, .Text = "StrucPLUS(tm) 21.1.0 " & strTitle}
+            Using objInputBox As New InputBoxInteger With {.bolPublicAllowZero = bolAllowZero, .Text = "StrucPLUS(tm) 21.1.0 " & strTitle}
 
-            ' intDefault must lie in 1 to 10000, the control's range; outside it the assignment
+            ' intDefault must lie in 0 to 10000, the control's range; outside it the assignment
             ' throws and 0 is returned.
             objInputBox.uxInteger.Value = intDefault
             objInputBox.uxLabel.Text = strText
@@ -39,6 +39,7 @@ Public NotInheritable Class InputBoxIntegerHelper
                 End If
             Else : Return Nothing
             End If
+            End Using
 
         Catch ex As System.Exception
             clsError.DrameVioSupport_Exception(ex, "", 0)

@@ -56,7 +56,6 @@ Public NotInheritable Class clsBelvaTroLoad
 
     Public Shared Sub BelvaTroLoadArx(acDoc As Autodesk.AutoCAD.ApplicationServices.Document, strArxFullFileName As String)
         Try
-            strArxFullFileName = Replace(strArxFullFileName, "\", "\\", , , CompareMethod.Text)
             clsBelvaTroMessaging.BelvaTro_Prompt("Loading " & strArxFullFileName)
             SystemObjects.DynamicLinker.LoadModule(strArxFullFileName, False, False)
         Catch ex As System.Exception

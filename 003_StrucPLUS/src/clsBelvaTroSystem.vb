@@ -41,10 +41,10 @@ Public Class clsBelvaTroSystem
 
     Public Shared Function BelvaTro_PlatformVersion() As Double
         Try
-            ' Major and minor joined as text then parsed, e.g. 24 and 1 give 24.1. After an
-            ' exception the function returns 0.
+            ' Major and minor joined as text then parsed with Val, which reads the dot in any locale,
+            ' e.g. 24 and 1 give 24.1. After an exception the function returns 0.
             Dim strPlatformVersion As String = Core.Application.Version.Major.ToString & "." & Core.Application.Version.Minor.ToString
-            Return CDbl(strPlatformVersion)
+            Return Val(strPlatformVersion)
         Catch ex As System.Exception
             clsError.DrameVioSupport_Exception(ex, "", 0)
         End Try

@@ -14,6 +14,7 @@ Public NotInheritable Class clsRegistry
             If Key Is Nothing Then
                 Return False
             Else
+                Key.Close()
                 Return True
             End If
         Catch ex As Exception
@@ -31,7 +32,6 @@ Public NotInheritable Class clsRegistry
             ' Checks the count before indexing, so a key with no subkeys returns False without
             ' reading a name. Names are compared case-insensitively.
             Do Until keyExists = True Or (i = regKey.SubKeyCount)
-                MsgBox(regKey.GetSubKeyNames(i).ToLower)
                 If regKey.GetSubKeyNames(i).ToLower = strSubKey.ToLower Then keyExists = True
                 i += 1
             Loop
@@ -74,8 +74,9 @@ Public NotInheritable Class clsRegistry
 
             If InStr(strSubKey, "\") > 0 Then
                 'branching required
-                keyexists = regKey.OpenSubKey(Left(strSubKey, InStr(strSubKey, "\") - 1))
-                keyexists = DrameVioSupport_regGet_SubKey(keyexists, Mid(strSubKey, InStr(strSubKey, "\") + 1))
+                Using parentKey As RegistryKey = regKey.OpenSubKey(Left(strSubKey, InStr(strSubKey, "\") - 1))
+                    keyexists = DrameVioSupport_regGet_SubKey(parentKey, Mid(strSubKey, InStr(strSubKey, "\") + 1))
+                End Using
             Else
                 keyexists = regKey.OpenSubKey(strSubKey)
             End If
@@ -95,20 +96,21 @@ Public NotInheritable Class clsRegistry
     Public Shared Function DrameVioSupport_RegistryGetValue(regRoot As Microsoft.Win32.RegistryKey, strKey As String, strRegistryName As String, Optional objDefault As Object = Nothing) As Object
         Try
 
-            Dim ksrc As RegistryKey = regRoot.OpenSubKey(strKey, False)
-            If ksrc IsNot Nothing Then
-                Return ksrc.GetValue(strRegistryName, objDefault)
-            Else
-                'set default if used
-                If objDefault IsNot Nothing Then
-                    If TypeOf (objDefault) Is Boolean Then
-                        DrameVioSupport_RegistrySetDWORDvalue(regRoot, strKey, strRegistryName, objDefault)
-                    ElseIf TypeOf (objDefault) Is String Then
-                        DrameVioSupport_RegistrySetStringValue(regRoot, strKey, strRegistryName, objDefault)
+            Using ksrc As RegistryKey = regRoot.OpenSubKey(strKey, False)
+                If ksrc IsNot Nothing Then
+                    Return ksrc.GetValue(strRegistryName, objDefault)
+                Else
+                    'set default if used
+                    If objDefault IsNot Nothing Then
+                        If TypeOf (objDefault) Is Boolean Then
+                            DrameVioSupport_RegistrySetDWORDvalue(regRoot, strKey, strRegistryName, objDefault)
+                        ElseIf TypeOf (objDefault) Is String Then
+                            DrameVioSupport_RegistrySetStringValue(regRoot, strKey, strRegistryName, objDefault)
+                        End If
                     End If
+                    Return objDefault
                 End If
-                Return objDefault
-            End If
+            End Using
 
         Catch ex As Exception
             clsError.DrameVioSupport_Exception(ex, "", 0)
@@ -129,6 +131,7 @@ Public NotInheritable Class clsRegistry
                     ksrc = objParentKey.CreateSubKey(strSubKeyName)
                 End If
                 ksrc.SetValue(strValueName, objValue)
+                ksrc.Close()
 
 
             Catch ex As Exception
@@ -284,12 +287,13 @@ Public NotInheritable Class clsRegistry
                     ' The exe name is set only when bolMustHaveExe is on. Otherwise strExeTestName
                     ' stays empty and no file check runs.
                     If bolMustHaveExe And clsOperators.DrameVioSupport_NotNothingNotEmpty(strInstallLocation) Then
+                        If Not strInstallLocation.EndsWith("\") Then strInstallLocation &= "\"
 
                         ' The first matching product name decides the exe. A name containing both
                         ' "AutoCAD" and "Revit" is tested for Acad.exe.
                         If InStr(strName.ToUpper, "AUTOCAD".ToUpper) > 0 Then
-                            ' Joined without a separator, so InstallLocation must end in a
-                            ' backslash. For example, "C:\Program Files\Autodesk\AutoCAD\" gives
+                            ' A backslash is added above to an InstallLocation without one, so
+                            ' "C:\Program Files\Autodesk\AutoCAD" gives
                             ' "C:\Program Files\Autodesk\AutoCAD\Acad.exe".
                             strExeTestName = strInstallLocation & "Acad.exe"
                         ElseIf InStr(strName.ToUpper, "BRICSCAD".ToUpper) > 0 Then

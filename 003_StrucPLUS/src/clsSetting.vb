@@ -181,7 +181,8 @@ Public NotInheritable Class clsSetting
             clsError.intDebugPosition = 3
             Dim returnCode As Integer = WritePrivateProfileString(strSection, strKey, strValue, strTXTFile)
             Dim bolAddedOK As Boolean = False
-            If returnCode = 0 Then bolAddedOK = True
+            ' The API returns zero when the write fails.
+            If returnCode <> 0 Then bolAddedOK = True
             If returnCode = 1 Then bolAddedOK = True
             clsError.intDebugPosition = 4
             Return bolAddedOK

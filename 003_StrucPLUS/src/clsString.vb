@@ -165,9 +165,9 @@ Public NotInheritable Class clsString
                 End If
 
                 clsError.intDebugPosition = 7
-                ' Every occurrence of the matched digit text in the rest of the string is
-                ' replaced, not only the first. For example "5-5" at position 0 becomes "6-6".
-                strRestOfString = Replace(strRestOfString, strMatchValue, strNewNumber)
+                ' Only the first occurrence of the matched digit text, the first run, is replaced.
+                ' For example "5-5" at position 0 becomes "6-5".
+                strRestOfString = Replace(strRestOfString, strMatchValue, strNewNumber, 1, 1)
 
                 Return strBeginningOfString & strRestOfString
 
@@ -659,8 +659,8 @@ Public NotInheritable Class clsString
             ElseIf sFirstName.Contains("-LG-") Then : Return "Specialist Lighting"
             ElseIf sFirstName.Contains("LIGHTING") Then : Return "Lighting"
 
-            ElseIf sFirstName.Contains("MECH") Then : Return "Mechanical"
             ElseIf sFirstName.Contains("MECH-ELEC") Then : Return "Mechanical & Electrical"
+            ElseIf sFirstName.Contains("MECH") Then : Return "Mechanical"
 
             ElseIf sFirstName.Contains("NBN") Then : Return "National Broadband Network"
 

@@ -34,7 +34,7 @@ NotInheritable Public Class clsStrucPLUSLoadFromDLL
 
             clsError.intDebugPosition = 4
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
-
+            Call clsError.DrameVioSupport_Exception(ex, "", clsError.intDebugPosition)
         End Try
     End Sub
 

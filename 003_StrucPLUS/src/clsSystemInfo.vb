@@ -240,8 +240,8 @@ Public NotInheritable Class clsSystemInfo
     End Function
 
     ''' <summary>
-    ''' Every adapter configuration is scanned. When more than one matches, the last one wins and a
-    ''' message box appears for each match. Returns "" when none match.
+    ''' Every adapter configuration is scanned. When more than one matches, the last one wins.
+    ''' Returns "" when none match.
     ''' </summary>
     Public Shared Function DrameVioSupport_MACAddress() As String
         Dim objWMIService As Object
@@ -258,13 +258,10 @@ Public NotInheritable Class clsSystemInfo
         DrameVioSupport_MACAddress = ""
 
         For Each objItem In objItems
-            ' Both sides are late-bound Objects. Under Option Compare Text the hostname comparison
-            ' ignores case.
-            If objItem.DNSHostname = WshNetwork.computerName Then
+            ' The DNS host name, cut to the 15 characters of a NetBIOS name, is compared with the
+            ' computer name in any case; an adapter without a host name never matches.
+            If UCase(Left(objItem.DNSHostname & "", 15)) = UCase(WshNetwork.computerName) Then
                 DrameVioSupport_MACAddress = objItem.MacAddress
-                MsgBox("Description: " & objItem.Description & vbCr & _
-                    "DNS Hostname: " & objItem.DNSHostname & vbCr & _
-                    "MAC Address: " & objItem.MacAddress)
             End If
         Next
     End Function
@@ -349,9 +346,9 @@ Public NotInheritable Class clsSystemInfo
     End Function
 
     ''' <summary>
-    ''' Only the newest installed version is tested, unlike
-    ''' DrameVioSupport_get_MicrosoftOfficeVersion, which lists all of them. Entries in vers_find
-    ''' must match exactly apart from case, so " 2007" with a space does not match.
+    ''' Every installed version that DrameVioSupport_get_MicrosoftOfficeVersion lists is tested.
+    ''' Entries in vers_find must match exactly apart from case, so " 2007" with a space does not
+    ''' match.
     ''' </summary>
     Public Shared Function DrameVioSupport_Office_vers(ByRef vers_find As String) As String
         Dim office As String
@@ -377,12 +374,13 @@ Public NotInheritable Class clsSystemInfo
         End If
 
         vers = Split(vers_find, ",")
+        Dim versInstalled() As String = DrameVioSupport_get_MicrosoftOfficeVersion().Split({","c}, StringSplitOptions.RemoveEmptyEntries)
 
         ' The return type is String, so the Boolean is returned as "True" or "False".
         DrameVioSupport_Office_vers = False
 
         For x = 0 To UBound(vers)
-            If vers(x) = vers_test Then DrameVioSupport_Office_vers = True
+            If vers(x) = vers_test OrElse Array.IndexOf(versInstalled, vers(x)) >= 0 Then DrameVioSupport_Office_vers = True
         Next
     End Function
 
@@ -396,11 +394,11 @@ Public NotInheritable Class clsSystemInfo
         Dim pintResult As Integer
         Do Until intTimeoutCounter >= intWaitTimeMilliseconds
             Try
-                ' Opening with ReadWrite and FileShare.None succeeds only once no other handle
+                ' Opening for reading with FileShare.None succeeds only once no other handle
                 ' holds the file.
                 Using s1 As New System.IO.FileStream(strFullFilename,
                                                      System.IO.FileMode.Open,
-                                                     System.IO.FileAccess.ReadWrite,
+                                                     System.IO.FileAccess.Read,
                                                      System.IO.FileShare.None,
                                                      100)
                     ' An empty file returns -1 here without throwing, so it still counts as ready.
