@@ -28,21 +28,16 @@ Public NotInheritable Class InstallCADApp
 			End If
 			Dim strProfile As String = clsRegistry.DrameVioSupport_RegistryGetValue(Microsoft.Win32.Registry.CurrentUser, strRegistryKey, "CurProfile", Nothing)
 			' A missing or empty CurProfile falls back to the profile named "Default".
-			If clsOperators.DrameVioSupport_NotNothingNotEmpty(strProfile) Then
-				strProfile = strProfile
-			Else
+			If Not clsOperators.DrameVioSupport_NotNothingNotEmpty(strProfile) Then
 				strProfile = "Default"
 			End If
 
 			clsMessaging.DrameVioSupport_MsgBox("Configuring Bricscad Version: " & objWindowsInstalledProgram.DisplayVersion & vbCr & "Profile: " & strProfile)
 			clsBelvaTroSupportPaths.DrameVioSupport_addSupportPaths(strRegistryKey & "\" & strProfile, "Config", "SRCHPATH", objWindowsInstalledProgram)
 			
-			Dim strDLL As String 
-			Dim dblPid As Object
-			strDLL = objWindowsInstalledProgram.exeFile
 			' The program is launched after the registry step even if that step failed, since that
 			' step catches its own errors.
-			dblPid = Shell(strDLL, AppWinStyle.NormalFocus)
+			Shell(objWindowsInstalledProgram.exeFile, AppWinStyle.NormalFocus)
 
 		Catch ex as Exception
 			clsError.DrameVioSupport_Exception(ex, "", 0)

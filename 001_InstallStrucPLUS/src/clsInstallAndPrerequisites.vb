@@ -124,7 +124,7 @@ Public NotInheritable Class clsInstallAndPrerequisites
         Dim i As Integer
         Dim objR As Microsoft.Win32.RegistryKey
 
-        Dim objODBCKey As Microsoft.Win32.RegistryKey
+        Dim objInstalledUnderKey As Microsoft.Win32.RegistryKey
         Dim z As Integer
 
         Try
@@ -134,11 +134,11 @@ Public NotInheritable Class clsInstallAndPrerequisites
                 For i = 0 To objR.SubKeyCount - 1
                     Dim strInstalledUnderKey As String
                     strInstalledUnderKey = objR.GetSubKeyNames(i)
-                    objODBCKey = clsRegistry.DrameVioSupport_regGet_SubKey(Microsoft.Win32.Registry.CurrentUser, strRegKey & "\" & strInstalledUnderKey)
+                    objInstalledUnderKey = clsRegistry.DrameVioSupport_regGet_SubKey(Microsoft.Win32.Registry.CurrentUser, strRegKey & "\" & strInstalledUnderKey)
 
-                    For z = 0 To objODBCKey.SubKeyCount - 1
+                    For z = 0 To objInstalledUnderKey.SubKeyCount - 1
                         Dim strInstalledUnderKey2 As String
-                        strInstalledUnderKey2 = objODBCKey.GetSubKeyNames(z)
+                        strInstalledUnderKey2 = objInstalledUnderKey.GetSubKeyNames(z)
                         Dim strProductName As String = clsRegistry.DrameVioSupport_RegistryGetValue(regKey, strRegKey & "\" & strInstalledUnderKey & "\" & strInstalledUnderKey2, "ProductName", Nothing)
                         If clsOperators.DrameVioSupport_NotNothingNotEmpty(strProductName) Then
                             ' Example: ProductName "AutoCAD 2019" matches DisplayName "AutoCAD
@@ -155,7 +155,7 @@ Public NotInheritable Class clsInstallAndPrerequisites
                         End If
 
                     Next
-                    objODBCKey.Close()
+                    objInstalledUnderKey.Close()
                 Next
                 objR.Close()
             End If
@@ -246,7 +246,7 @@ Public NotInheritable Class clsInstallAndPrerequisites
             strAppPluginFolder = strAppPluginFolderApplicationPlugins & "\StrucPLUS.bundle"
             ' Only the bundle folder is created. The ApplicationPlugins parent must already
             ' exist, which the check above ensures.
-            clsFileAndFolder.DrameVioSupport_CreateFolder((strAppPluginFolder))
+            clsFileAndFolder.DrameVioSupport_CreateFolder(strAppPluginFolder)
 
 
             DrameVioSupport_GetApplicationPluginsFolder_AutoCAD = strAppPluginFolder

@@ -16,11 +16,8 @@ Friend Class clsMessaging
                 strPrompt &= " "
             End While
 
-            Const vbMsgBoxSetForeground = 65536
-            Const vbSystemModal = 4096
-
-            ' 65536 Or 4096 = 69632 brings the box to the foreground and makes it system-modal, so
-            ' it cannot be hidden behind the CAD window.
+            ' Brings the box to the foreground and makes it system-modal, so it cannot be hidden
+            ' behind the CAD window.
             Dim d As Integer = vbMsgBoxSetForeground Or vbSystemModal
 
             MsgBox(strPrompt, d, "StrucPLUS(tm) 21.1.0 Message")
@@ -69,7 +66,6 @@ Friend Class clsMessaging
     Public Shared Function DrameVioSupport_YesNo(ByVal strPrompt As String, ByVal bolDefault As Boolean) As Boolean
         Try
             Dim result As Long
-            Const vbYes = 6
 
             If bolDefault = True Then
                 result = MsgBox(strPrompt, MsgBoxStyle.YesNo, "StrucPLUS(tm) 21.1.0 Message")    ' Display MsgBox.
