@@ -39,10 +39,10 @@ Public Class InputBoxInteger
         End If
     End Sub
     Private Sub InputBoxInteger_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
-        clsForms.DrameVioSupport_SaveFormSize((Me), False)
+        clsForms.DrameVioSupport_SaveFormSize(Me, False)
     End Sub
     Private Sub InputBoxInteger_Load(sender As Object, e As EventArgs) Handles Me.Load
-        clsForms.DrameVioSupport_SetFormSize((Me), False)
+        clsForms.DrameVioSupport_SetFormSize(Me, False)
         ' Run on load so the starting value sets OK and the warning before any key is pressed.
         InputBoxInteger_mode()
     End Sub

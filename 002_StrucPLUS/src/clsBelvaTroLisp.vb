@@ -310,12 +310,10 @@ Public NotInheritable Class clsBelvaTroLisp
             Dim ss As SelectionSet = SelectionSet.FromObjectIds(ids)
             Dim sslistObjectId As ObjectId() = ss.GetObjectIds()
 
-            Dim rblAutoCAD As ResultBuffer
-            Dim rblAutoCAD2 As New ResultBuffer()
+            Dim rblAutoCAD As New ResultBuffer()
             ' Buffer layout: the selection set first, then for each id its ObjectId followed by
             ' its handle as text. For example, two ids give 1 + 2 × 2 = 5 items.
-            rblAutoCAD2.Add(New TypedValue(CInt(LispDataType.SelectionSet), ss))
-            rblAutoCAD = rblAutoCAD2
+            rblAutoCAD.Add(New TypedValue(CInt(LispDataType.SelectionSet), ss))
 
 
             For Each id As ObjectId In sslistObjectId

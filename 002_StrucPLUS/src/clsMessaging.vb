@@ -10,8 +10,8 @@ Friend Class clsMessaging
         ' shown as 2.5 seconds.
         Dim TimeSpan As System.TimeSpan = glCompany.datePublic_FunctionStartTime.Subtract(datePublic_FunctionFinishTime)
         ' TIME DIFFERENCE IN MILLISECONDS.
-        Dim TimeInSeconds As Double = TimeSpan.TotalMilliseconds()
-        DrameVioSupport_MsgBox("The time taken to execute the function is: " & (-(TimeInSeconds)) / 1000 & " seconds")
+        Dim TimeInMilliseconds As Double = TimeSpan.TotalMilliseconds()
+        DrameVioSupport_MsgBox("The time taken to execute the function is: " & (-(TimeInMilliseconds)) / 1000 & " seconds")
     End Sub
     '''<summary>MsgBox with 48 character limit, set for developer at title bar...</summary>
     Public Shared Sub DrameVioSupport_MsgBox(ByVal strPrompt As String)
@@ -20,8 +20,7 @@ Friend Class clsMessaging
             ' from being cut. A 10-character prompt gets 38 spaces; prompts of 48 or more
             ' characters are left unchanged.
             While Len(strPrompt) < 48 : strPrompt = strPrompt & " " : End While 'pad to 48 chars to change msgbox title...
-            ' 4096 is the value of MsgBoxStyle.SystemModal.
-            Dim intStyle As Integer = (4096 Or MsgBoxStyle.MsgBoxSetForeground) '4096 = topmost...
+            Dim intStyle As Integer = (MsgBoxStyle.SystemModal Or MsgBoxStyle.MsgBoxSetForeground) 'topmost...
             MsgBox(strPrompt, intStyle, "StrucPLUS(tm) 21.1.0 Message")
         Catch ex As Exception
             clsError.DrameVioSupport_Exception(ex, "", 0) : Exit Sub

@@ -49,14 +49,14 @@ Public NotInheritable Class clsRegistry
     ''' <summary>
     ''' Same comparison as DrameVioSupport_regGet_SubKeyExist, but over the value names of regKey.
     ''' </summary>
-    Private Function DrameVioSupport_regGet_ValueExist(ByVal regKey As RegistryKey, ByVal strstrValueName As String) As Boolean
+    Private Function DrameVioSupport_regGet_ValueExist(ByVal regKey As RegistryKey, ByVal strValueName As String) As Boolean
         Try
             Dim bolKeyExist As Boolean = False
 
             Dim intID As Integer = 0
             Dim intMAX As Integer = regKey.ValueCount
             Do Until bolKeyExist Or intID = intMAX
-                If regKey.GetValueNames()(intID).ToLower() = strstrValueName.ToLower() Then
+                If regKey.GetValueNames()(intID).ToLower() = strValueName.ToLower() Then
                     bolKeyExist = True
                 End If
                 intID = intID + 1
