@@ -101,16 +101,12 @@ Public NotInheritable Class clsBelvaTroLisp
     Public Shared Function BelvaTro_GetLispSymbol(ByVal acDoc As Autodesk.AutoCAD.ApplicationServices.Document, ByVal strSymbolName As String) As Object
         Try
 
-            Dim objTypedVal As Object
-
             clsError.intDebugPosition = 1
             If Not acDoc Is Nothing Then
 
                 ' Returns Nothing when the document is null or an exception is caught. The caught
                 ' exception is reported on the prompt.
-                objTypedVal = acDoc.GetLispSymbol(strSymbolName)
-
-                Return objTypedVal
+                Return acDoc.GetLispSymbol(strSymbolName)
 
             End If
 
@@ -161,20 +157,18 @@ Public NotInheritable Class clsBelvaTroLisp
         Try
             Dim mySs As Autodesk.AutoCAD.EditorInput.SelectionSet = Autodesk.AutoCAD.EditorInput.SelectionSet.FromObjectIds(ids)
             Dim myResult As ObjectId() = mySs.GetObjectIds
-            Dim myList As ResultBuffer
-            Dim mList As New ResultBuffer()
+            Dim myList As New ResultBuffer()
             ' The order is fixed: the selection set first, then an ObjectId and its handle text
             ' for each id. Two ids give 5 items.
-            mList.Add(New TypedValue(5007, mySs))
+            myList.Add(New TypedValue(LispDataType.SelectionSet, mySs))
 
-            myList = mList
-            Dim HoloId As ObjectId
-            For Each HoloId In myResult
+            Dim id As ObjectId
+            For Each id In myResult
 
-                myList.Add(New TypedValue(5006, HoloId))
-                myList.Add(New TypedValue(5005, HoloId.Handle.ToString()))
+                myList.Add(New TypedValue(LispDataType.ObjectId, id))
+                myList.Add(New TypedValue(LispDataType.Text, id.Handle.ToString()))
 
-            Next HoloId
+            Next id
 
             acDoc.SetLispSymbol(strSymbolName, myList)
             Return

@@ -21,26 +21,26 @@ Public NotInheritable Class clsBelvaTroLoad
 
             '§ Construct full name for compiled version (e.g. .FAS)
             Dim strFullFileNameFasRaw As String = clsFileAndFolder.DrameVioSupport_TrailingSlash(strFolder) & strFile_Name & ".fas"
-            Dim strFullFileNameFasClean As String = Nothing
+            Dim strLispFileFullName As String = Nothing
             ' A compiled .fas in the folder wins over the .lsp source; the .lsp is only tried when
             ' no .fas exists.
             If clsFileAndFolder.DrameVioSupport_FileExists(strFullFileNameFasRaw, False) Then
-                strFullFileNameFasClean = strFullFileNameFasRaw
+                strLispFileFullName = strFullFileNameFasRaw
             Else
 
                 '§ Construct full name for LSP version
                 Dim strFullFileNameLspRaw As String = clsFileAndFolder.DrameVioSupport_TrailingSlash(strFolder) & strFile_Name & ".lsp"
                 If clsFileAndFolder.DrameVioSupport_FileExists(strFullFileNameLspRaw, False) Then
-                    strFullFileNameFasClean = strFullFileNameLspRaw
+                    strLispFileFullName = strFullFileNameLspRaw
                 End If
             End If
 
             '§ LOAD command goes here
-            If Not IsNothing(strFullFileNameFasClean) Then
+            If Not IsNothing(strLispFileFullName) Then
                 ' Backslashes are doubled because the path sits inside a LISP string, e.g.
                 ' C:\Lisp\a.fas becomes C:\\Lisp\\a.fas.
-                Dim strFullFileNameFasClean2 As String = Replace(strFullFileNameFasClean, "\", "\\", , , CompareMethod.Text)
-                Dim strCommand As String = "(load " & Chr(34) & strFullFileNameFasClean2 & Chr(34) & ")" & vbCr
+                Dim strLispFileFullNameEscaped As String = Replace(strLispFileFullName, "\", "\\", , , CompareMethod.Text)
+                Dim strCommand As String = "(load " & Chr(34) & strLispFileFullNameEscaped & Chr(34) & ")" & vbCr
                 ' The load is queued on the command line, so the file is not yet loaded when this
                 ' method returns.
                 acDoc.SendStringToExecute(strCommand, True, False, False)

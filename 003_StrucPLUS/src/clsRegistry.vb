@@ -44,7 +44,7 @@ Public NotInheritable Class clsRegistry
         End Try
     End Function
 
-    Private Function DrameVioSupport_regGet_ValueExist(regKey As RegistryKey, strstrValueName As String) As Boolean
+    Private Function DrameVioSupport_regGet_ValueExist(regKey As RegistryKey, strValueName As String) As Boolean
         Try
             Dim keyExists = False
 
@@ -52,7 +52,7 @@ Public NotInheritable Class clsRegistry
             Dim i As Integer = 0
             ' Value names are compared case-insensitively, and the loop stops at the first match.
             Do Until keyExists = True Or (i = regKey.ValueCount)
-                If regKey.GetValueNames(i).ToLower = strstrValueName.ToLower Then keyExists = True
+                If regKey.GetValueNames(i).ToLower = strValueName.ToLower Then keyExists = True
                 i += 1
             Loop
 
@@ -187,13 +187,13 @@ Public NotInheritable Class clsRegistry
             clsError.intDebugPosition = 4
             If rkList IsNot Nothing Then
 
-                Dim regeilOfView As RegistryKey = registryView64
+                Dim regularView As RegistryKey = registryView64
                 ' SubKeyCount is read on every pass and GetSubKeyNames re-reads all names, so each
                 ' index maps to the key's current list.
                 Do Until i = rkList.SubKeyCount
                     Dim strUninstallFolder As String = rkList.GetSubKeyNames(i)
                     Dim strUninstallKey As String = strSearchKey & "\" & strUninstallFolder
-                    DrameVioSupport_WindowsUninstallProgramsToListOfInstalledPrograms_CheckAndAddProperties("1", bolMustHaveExe, regeilOfView, strUninstallKey, ListOfWindowsInstalledProgram)
+                    DrameVioSupport_WindowsUninstallProgramsToListOfInstalledPrograms_CheckAndAddProperties("1", bolMustHaveExe, regularView, strUninstallKey, ListOfWindowsInstalledProgram)
                     i += 1
                 Loop
                 rkList.Close()
@@ -207,11 +207,11 @@ Public NotInheritable Class clsRegistry
                 rkList = DrameVioSupport_regGet_SubKey(registryViewRegular, strSearchKey)
                 clsError.intDebugPosition = 6
                 If rkList IsNot Nothing Then
-                    Dim regeilOfView As RegistryKey = registryViewRegular
+                    Dim regularView As RegistryKey = registryViewRegular
                     Do Until i = rkList.SubKeyCount
                         Dim strUninstallFolder As String = rkList.GetSubKeyNames(i)
                         Dim strUninstallKey As String = strSearchKey & "\" & strUninstallFolder
-                        DrameVioSupport_WindowsUninstallProgramsToListOfInstalledPrograms_CheckAndAddProperties("2", bolMustHaveExe, regeilOfView, strUninstallKey, ListOfWindowsInstalledProgram)
+                        DrameVioSupport_WindowsUninstallProgramsToListOfInstalledPrograms_CheckAndAddProperties("2", bolMustHaveExe, regularView, strUninstallKey, ListOfWindowsInstalledProgram)
                         i += 1
                     Loop
                     rkList.Close()
@@ -221,12 +221,12 @@ Public NotInheritable Class clsRegistry
                 strSearchKey = "SOFTWARE\Wow6432Node\Microsoft\Windows\CurrentVersion\Uninstall"
                 rkList = DrameVioSupport_regGet_SubKey(registryView64, strSearchKey)
                 If rkList IsNot Nothing Then
-                    Dim regeilOfView As RegistryKey = registryView64
+                    Dim regularView As RegistryKey = registryView64
                     clsError.intDebugPosition = 9
                     Do Until i = rkList.SubKeyCount
                         Dim strUninstallFolder As String = rkList.GetSubKeyNames(i)
                         Dim strUninstallKey As String = strSearchKey & "\" & strUninstallFolder
-                        DrameVioSupport_WindowsUninstallProgramsToListOfInstalledPrograms_CheckAndAddProperties("3", bolMustHaveExe, regeilOfView, strUninstallKey, ListOfWindowsInstalledProgram)
+                        DrameVioSupport_WindowsUninstallProgramsToListOfInstalledPrograms_CheckAndAddProperties("3", bolMustHaveExe, regularView, strUninstallKey, ListOfWindowsInstalledProgram)
                         i += 1
                     Loop
                     rkList.Close()

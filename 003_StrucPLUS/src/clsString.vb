@@ -150,7 +150,7 @@ Public NotInheritable Class clsString
                 clsError.intDebugPosition = 5
                 'we need to increment the string
                 Dim intNewNumber As Integer = intMatchValue + intIncrementBy
-                Dim intNewNumberLenngtn As Integer = intNewNumber.ToString.Length
+                Dim intNewNumberLength As Integer = intNewNumber.ToString.Length
                 Dim initialnumberlen As String = intMatchValue.ToString
                 Dim strNewNumber As String
 
@@ -158,7 +158,7 @@ Public NotInheritable Class clsString
                 clsError.intDebugPosition = 6
                 ' Padding applies only when the new number is shorter than intNumberLength. A
                 ' longer one is written in full, so 999 + 1 with length 3 gives "1000".
-                If intNewNumberLenngtn < intNumberLength Then
+                If intNewNumberLength < intNumberLength Then
                     strNewNumber = String.Format("{0:D" & intNumberLength & "}", intNewNumber)
                 Else
                     strNewNumber = intNewNumber.ToString
@@ -407,18 +407,18 @@ Public NotInheritable Class clsString
         ' to the left. If the specified number is too large, digits are removed from left.
 
         Dim length_num As String
-        Dim length_If As Integer
+        Dim length_length1 As Integer
         length_num = length_num1
-        length_If = Len(length_num)
+        length_length1 = Len(length_num)
 
-        If length_If < length_leng Then
-            Do Until length_If = length_leng
+        If length_length1 < length_leng Then
+            Do Until length_length1 = length_leng
                 length_num = "0" & length_num
-                length_If = Len(length_num)
+                length_length1 = Len(length_num)
             Loop
         End If
 
-        If length_If > length_leng Then
+        If length_length1 > length_leng Then
             length_num = Right(length_num, length_leng)
         End If
 

@@ -26,10 +26,8 @@ NotInheritable Public Class clsStrucPLUSLoadFromDLL
             ' The symbols are set before SP2000.lsp is loaded so its routines find the install
             ' folder and version already defined.
             Call clsBelvaTroLisp.BelvaTro_SetLispSymbolViaSendStringToExecute(acDoc, "StrucPLUS_Install_Path", glCompany.strPublicProduct_folderRoot)
-            ' These literals match strPublicConstProductMajorVersion and
-            ' strPublicConstProductVersion in glProduct; change them together.
-            Call clsBelvaTroLisp.BelvaTro_SetLispSymbolViaSendStringToExecute(acDoc, "strPublicStrucPLUS_CurVer", "21.1")
-            Call clsBelvaTroLisp.BelvaTro_SetLispSymbolViaSendStringToExecute(acDoc, "strPublicStrucPLUS_ProductVersion", "21.1.0")
+            Call clsBelvaTroLisp.BelvaTro_SetLispSymbolViaSendStringToExecute(acDoc, "strPublicStrucPLUS_CurVer", glProduct.strPublicConstProductMajorVersion)
+            Call clsBelvaTroLisp.BelvaTro_SetLispSymbolViaSendStringToExecute(acDoc, "strPublicStrucPLUS_ProductVersion", glProduct.strPublicConstProductVersion)
             Call clsBelvaTroLoad.BelvaTroLoadLisp(acDoc, "SP2000.lsp", glCompany.strPublicProduct_folderRoot)
 
             clsError.intDebugPosition = 4

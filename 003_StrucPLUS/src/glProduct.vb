@@ -19,11 +19,7 @@ NotInheritable Public Class glProduct
     Public Const strPublicConstProductName As String = "StrucPLUS"
     Public Const strPublicConstProductMajorVersion As String = "21.1"
     Public Const strPublicConstProductSubVersion As String = ".0"
-    ''' <summary>
-    ''' Must equal strPublicConstProductMajorVersion &amp; strPublicConstProductSubVersion, that is
-    ''' "21.1" &amp; ".0".
-    ''' </summary>
-    Public Const strPublicConstProductVersion As String = "21.1.0"
+    Public Const strPublicConstProductVersion As String = strPublicConstProductMajorVersion & strPublicConstProductSubVersion
     ''' <summary>
     ''' Evaluates to "StrucPLUS(tm) 21.1.0".
     ''' </summary>

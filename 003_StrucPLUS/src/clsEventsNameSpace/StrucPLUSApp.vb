@@ -17,8 +17,8 @@ Namespace clsEventsNameSpace
             Try
                 glCompany.DorleRex_SetGlobals()
 
-                Dim strPath As String = System.Reflection.Assembly.GetExecutingAssembly().FullName
-                clsBelvaTroMessaging.BelvaTro_Prompt("Loading " & strPath)
+                Dim strFullName As String = System.Reflection.Assembly.GetExecutingAssembly().FullName
+                clsBelvaTroMessaging.BelvaTro_Prompt("Loading " & strFullName)
 
                 'Add eventHandler for QuitEvent
                 AddHandler Application.BeginQuit, AddressOf StrucPLUS.clsEventsNameSpace.StrucPLUSCommands.StrucPLUS_app_BeginQuit_dotNetEvent
@@ -48,8 +48,8 @@ Namespace clsEventsNameSpace
 
         <LispFunction("StrucPLUS_dotNetLoaded_dotNet")>
         Public Function StrucPLUS_dotNetLoaded_dotNet() As Boolean
-            Dim strPath As String = System.Reflection.Assembly.GetExecutingAssembly().FullName()
-            clsBelvaTroMessaging.BelvaTro_MsgBox_Prompt(strPath & " Loaded...")
+            Dim strFullName As String = System.Reflection.Assembly.GetExecutingAssembly().FullName()
+            clsBelvaTroMessaging.BelvaTro_MsgBox_Prompt(strFullName & " Loaded...")
             Return True
         End Function
 
