@@ -853,7 +853,7 @@ Public NotInheritable Class clsString
 
                 ' The token "testforwildcard" marks each "*" so that FilterText can cut at it.
                 ' Input text that already contains the token is cut there too.
-                Dim strookName As String = Replace(strFind, "*", "testforwildcard")
+                Dim strFindName As String = Replace(strFind, "*", "testforwildcard")
                 Dim strReplaceName As String = Replace(strReplace, "*", "testforwildcard")
 
                 Dim strFindNoWildcard As String = Replace(strFind, "*", "")
@@ -861,12 +861,12 @@ Public NotInheritable Class clsString
 
                 ' With a flag set but no "*" in either text, the expression is returned
                 ' unchanged.
-                If (strookName Like "*testforwildcard*") Or (strReplaceName Like "*testforwildcard*") Then
+                If (strFindName Like "*testforwildcard*") Or (strReplaceName Like "*testforwildcard*") Then
 
                     If bolMatchCase = True Then
 
-                        Dim strFindBeforeWildcard = DrameVioSupport_FilterText(strookName, Nothing, "testforwildcard")
-                        Dim strFindAfterWildCard = DrameVioSupport_FilterText(strookName, "testforwildcard", Nothing)
+                        Dim strFindBeforeWildcard = DrameVioSupport_FilterText(strFindName, Nothing, "testforwildcard")
+                        Dim strFindAfterWildCard = DrameVioSupport_FilterText(strFindName, "testforwildcard", Nothing)
                         Dim strReplaceBeforeWildcard = DrameVioSupport_FilterText(strReplaceName, Nothing, "testforwildcard")
                         Dim strReplaceAfterWildCard = DrameVioSupport_FilterText(strReplaceName, "testforwildcard", Nothing)
 
@@ -893,8 +893,8 @@ Public NotInheritable Class clsString
                             Dim strReplaceBeforeWildcard As String
                             Dim strReplaceAfterWildCard As String
 
-                            strFindBeforeWildcard = DrameVioSupport_FilterText(strookName, Nothing, "testforwildcard")
-                            strFindAfterWildCard = DrameVioSupport_FilterText(strookName, "testforwildcard", Nothing)
+                            strFindBeforeWildcard = DrameVioSupport_FilterText(strFindName, Nothing, "testforwildcard")
+                            strFindAfterWildCard = DrameVioSupport_FilterText(strFindName, "testforwildcard", Nothing)
                             strReplaceBeforeWildcard = DrameVioSupport_FilterText(strReplaceName, Nothing, "testforwildcard")
                             strReplaceAfterWildCard = DrameVioSupport_FilterText(strReplaceName, "testforwildcard", Nothing)
 
